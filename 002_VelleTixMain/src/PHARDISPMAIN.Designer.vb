@@ -135,9 +135,9 @@ Partial Class PHARDISPMAIN
         '
         Me.CTxt_FLVFile_Output.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.CTxt_FLVFile_Output.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_FLVFile_Output.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NonFormat
+        Me.CTxt_FLVFile_Output.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_FLVFile_Output.ImeMode = System.Windows.Forms.ImeMode.Off
-        Me.CTxt_FLVFile_Output.InputMode = ContCtrlLIB.CTxt.InputModes.CharNormal
+        Me.CTxt_FLVFile_Output.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_FLVFile_Output.Location = New System.Drawing.Point(129, 279)
         Me.CTxt_FLVFile_Output.LostFocusFormat = Nothing
         Me.CTxt_FLVFile_Output.LostFocusMaxByte = 0
@@ -156,9 +156,9 @@ Partial Class PHARDISPMAIN
         '
         Me.CTxt_File_Output.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.CTxt_File_Output.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_File_Output.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NonFormat
+        Me.CTxt_File_Output.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_File_Output.ImeMode = System.Windows.Forms.ImeMode.Off
-        Me.CTxt_File_Output.InputMode = ContCtrlLIB.CTxt.InputModes.CharNormal
+        Me.CTxt_File_Output.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_File_Output.Location = New System.Drawing.Point(129, 252)
         Me.CTxt_File_Output.LostFocusFormat = Nothing
         Me.CTxt_File_Output.LostFocusMaxByte = 0
@@ -178,9 +178,9 @@ Partial Class PHARDISPMAIN
         Me.CTxt_File_Input.BackColor = System.Drawing.Color.White
         Me.CTxt_File_Input.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.CTxt_File_Input.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_File_Input.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NonFormat
+        Me.CTxt_File_Input.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_File_Input.ImeMode = System.Windows.Forms.ImeMode.Off
-        Me.CTxt_File_Input.InputMode = ContCtrlLIB.CTxt.InputModes.CharNormal
+        Me.CTxt_File_Input.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_File_Input.Location = New System.Drawing.Point(129, 225)
         Me.CTxt_File_Input.LostFocusFormat = Nothing
         Me.CTxt_File_Input.LostFocusMaxByte = 0

@@ -389,7 +389,7 @@ Public Class PHARDISPMAIN
         End If
 
         'PowerPoint録画(AVI)ファイル作成可能か確認
-        f_num = FOpen(AviFileName, ContCtrlLIB.ContTool.FOpenMode.WriteOnly)
+        f_num = FOpen(AviFileName, ContCtrlLIB.ContTool.FOpenMode.FWriteOnly)
         If f_num < 0 Then
             If Exec_mode = 2 Then
                 C_MSGBOX("録画(AVI)ファイルが作成できません。" & vbCrLf & _
@@ -1395,7 +1395,7 @@ PptCaptureBot:
         End If
 
         '動画(FLV)ファイル作成可能か確認
-        ff = FOpen(flvfilename, ContCtrlLIB.ContTool.FOpenMode.WriteOnly)
+        ff = FOpen(flvfilename, ContCtrlLIB.ContTool.FOpenMode.FWriteOnly)
         If ff < 0 Then
             C_MSGBOX("指定の動画(FLV)ファイルが作成できません。" & vbCrLf & _
                      "作成フォルダへの権限を確認してください。", "E", 0, MsgBoxStyle.OkOnly)

@@ -163,9 +163,9 @@ Partial Class PharUploadLogin
         '
         Me.CTxt_Passwd.BackColor = System.Drawing.Color.White
         Me.CTxt_Passwd.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_Passwd.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.None
+        Me.CTxt_Passwd.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Passwd.ImeMode = System.Windows.Forms.ImeMode.Disable
-        Me.CTxt_Passwd.InputMode = ContCtrlLIB.CTxt.InputModes.None
+        Me.CTxt_Passwd.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Passwd.Location = New System.Drawing.Point(125, 124)
         Me.CTxt_Passwd.LostFocusFormat = Nothing
         Me.CTxt_Passwd.LostFocusMaxByte = 0
@@ -185,9 +185,9 @@ Partial Class PharUploadLogin
         '
         Me.CTxt_Id.BackColor = System.Drawing.Color.White
         Me.CTxt_Id.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_Id.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.None
+        Me.CTxt_Id.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Id.ImeMode = System.Windows.Forms.ImeMode.Disable
-        Me.CTxt_Id.InputMode = ContCtrlLIB.CTxt.InputModes.None
+        Me.CTxt_Id.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Id.Location = New System.Drawing.Point(125, 97)
         Me.CTxt_Id.LostFocusFormat = Nothing
         Me.CTxt_Id.LostFocusMaxByte = 0

@@ -364,9 +364,9 @@ Partial Class PharUploader
         '
         Me.CTxt_FLVFile.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.CTxt_FLVFile.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_FLVFile.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_FLVFile.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_FLVFile.ImeMode = System.Windows.Forms.ImeMode.Off
-        Me.CTxt_FLVFile.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_FLVFile.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_FLVFile.Location = New System.Drawing.Point(259, 483)
         Me.CTxt_FLVFile.LostFocusFormat = Nothing
         Me.CTxt_FLVFile.LostFocusMaxByte = 0
@@ -385,9 +385,9 @@ Partial Class PharUploader
         '
         Me.CTxt_AVIFile.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.CTxt_AVIFile.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_AVIFile.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_AVIFile.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_AVIFile.ImeMode = System.Windows.Forms.ImeMode.Off
-        Me.CTxt_AVIFile.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_AVIFile.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_AVIFile.Location = New System.Drawing.Point(259, 445)
         Me.CTxt_AVIFile.LostFocusFormat = Nothing
         Me.CTxt_AVIFile.LostFocusMaxByte = 0
@@ -406,9 +406,9 @@ Partial Class PharUploader
         '
         Me.CTxt_Img.BackColor = System.Drawing.Color.White
         Me.CTxt_Img.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-        Me.CTxt_Img.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_Img.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Img.ImeMode = System.Windows.Forms.ImeMode.[On]
-        Me.CTxt_Img.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_Img.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Img.Location = New System.Drawing.Point(260, 521)
         Me.CTxt_Img.LostFocusFormat = Nothing
         Me.CTxt_Img.LostFocusMaxByte = 0
@@ -427,9 +427,9 @@ Partial Class PharUploader
         '
         Me.CTxt_Title.BackColor = System.Drawing.Color.White
         Me.CTxt_Title.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_Title.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_Title.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Title.ImeMode = System.Windows.Forms.ImeMode.[On]
-        Me.CTxt_Title.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_Title.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Title.Location = New System.Drawing.Point(121, 339)
         Me.CTxt_Title.LostFocusFormat = Nothing
         Me.CTxt_Title.LostFocusMaxByte = 0
@@ -448,9 +448,9 @@ Partial Class PharUploader
         '
         Me.CTxt_Lecturer_Name.BackColor = System.Drawing.Color.White
         Me.CTxt_Lecturer_Name.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_Lecturer_Name.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_Lecturer_Name.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Lecturer_Name.ImeMode = System.Windows.Forms.ImeMode.[On]
-        Me.CTxt_Lecturer_Name.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_Lecturer_Name.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Lecturer_Name.Location = New System.Drawing.Point(121, 366)
         Me.CTxt_Lecturer_Name.LostFocusFormat = Nothing
         Me.CTxt_Lecturer_Name.LostFocusMaxByte = 0
@@ -469,9 +469,9 @@ Partial Class PharUploader
         '
         Me.CTxt_Contents.BackColor = System.Drawing.Color.White
         Me.CTxt_Contents.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_Contents.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_Contents.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_Contents.ImeMode = System.Windows.Forms.ImeMode.[On]
-        Me.CTxt_Contents.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_Contents.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_Contents.Location = New System.Drawing.Point(121, 191)
         Me.CTxt_Contents.LostFocusFormat = Nothing
         Me.CTxt_Contents.LostFocusMaxByte = 0
@@ -492,9 +492,9 @@ Partial Class PharUploader
         '
         Me.CTxt_ContentsName.BackColor = System.Drawing.Color.White
         Me.CTxt_ContentsName.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.CTxt_ContentsName.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.NONE
+        Me.CTxt_ContentsName.FormatValueType = ContCtrlLIB.CTxt.FormatValueTypes.文字
         Me.CTxt_ContentsName.ImeMode = System.Windows.Forms.ImeMode.[On]
-        Me.CTxt_ContentsName.InputMode = ContCtrlLIB.CTxt.InputModes.ALL
+        Me.CTxt_ContentsName.InputMode = ContCtrlLIB.CTxt.InputModes.すべて
         Me.CTxt_ContentsName.Location = New System.Drawing.Point(121, 164)
         Me.CTxt_ContentsName.LostFocusFormat = Nothing
         Me.CTxt_ContentsName.LostFocusMaxByte = 0

@@ -630,7 +630,7 @@ Public Class PharUploader
         ' Creating and deleting the target file first shows early whether the folder can be
         ' written, before the long conversion starts.
         Dim fno As Integer
-        fno = FOpen(File2, FOpenMode.GENERAL_READ_WR_NEW)
+        fno = FOpen(File2, FOpenMode.FWriteOnly)
         If fno < 0 Then
             C_MSGBOX("指定の動画(FLV)ファイルが作成できません。" & vbCrLf & _
                      "作成フォルダへの権限を確認してください。", "E", 0, MsgBoxStyle.OkOnly)
