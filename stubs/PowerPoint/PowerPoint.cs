@@ -1,6 +1,15 @@
-// SKELETON (to be replaced): stand-in for PowerPoint's interop types.
+// Stand-in for PowerPoint (a host program reached over COM) and its interop assemblies
+// (Microsoft.Office.Interop.PowerPoint, Microsoft.Office.Core): only the members PHARDISPMAIN
+// uses. Open reads the slide count of a .pptx/.pptm; Run shows the show window with "n / N" on it;
+// click, arrow keys and Esc work in it; once the user closes it, calls fail as on a lost server.
 using System;
+using System.Drawing;
+using System.IO;
+using System.IO.Compression;
+using System.Linq;
 using System.Runtime.InteropServices;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
 using Microsoft.Office.Core;
 
 namespace Microsoft.Office.Core
@@ -10,10 +19,10 @@ namespace Microsoft.Office.Core
 
 namespace Microsoft.Office.Interop.PowerPoint
 {
-    public enum PpWindowState { ppWindowNormal = 1, ppWindowMinimized = 2, ppWindowMaximized = 3 }
-    public enum PpSlideShowType { ppShowTypeSpeaker = 1, ppShowTypeWindow = 2, ppShowTypeKiosk = 3 }
-    public enum PpSlideShowAdvanceMode { ppSlideShowManualAdvance = 1, ppSlideShowUseSlideTimings = 2, ppSlideShowRehearseNewTimings = 3 }
-    public enum PpSlideShowState { ppSlideShowRunning = 1, ppSlideShowPaused = 2, ppSlideShowBlackScreen = 3, ppSlideShowWhiteScreen = 4, ppSlideShowDone = 5 }
+    public enum PpWindowState { ppWindowNormal = 1, ppWindowMinimized = 2 }
+    public enum PpSlideShowType { ppShowTypeSpeaker = 1, ppShowTypeWindow = 2 }
+    public enum PpSlideShowAdvanceMode { ppSlideShowManualAdvance = 1 }
+    public enum PpSlideShowState { ppSlideShowRunning = 1, ppSlideShowDone = 5 }
 
     public interface Application
     {
@@ -26,63 +35,261 @@ namespace Microsoft.Office.Interop.PowerPoint
         void Quit();
     }
 
+    /// <summary>One PowerPoint instance; CreateObject("PowerPoint.Application") finds it by its ProgId.</summary>
     [ProgId("PowerPoint.Application")]
     public class ApplicationClass : Application
     {
-        public Presentations Presentations { get { throw new NotImplementedException(); } }
-        public MsoTriState Visible { get; set; }
-        public PpWindowState WindowState { get; set; }
-        public SlideShowWindows SlideShowWindows { get { throw new NotImplementedException(); } }
-        public int HWND { get { throw new NotImplementedException(); } }
-        public string Version { get { return "16.0"; } }
-        public void Quit() { }
+        internal ShowWindow show;
+        private bool lost;
+        private MsoTriState visible;
+        private PpWindowState windowState = PpWindowState.ppWindowNormal;
+
+        /// <summary>Throws what a call to a vanished COM server throws (RPC_S_SERVER_UNAVAILABLE).</summary>
+        internal void Alive()
+        {
+            if (lost) throw new COMException("The RPC server is unavailable. (Exception from HRESULT: 0x800706BA)", unchecked((int)0x800706BA));
+        }
+
+        internal void Lost() { lost = true; }
+
+        public Presentations Presentations { get { Alive(); return new Presentations(this); } }
+        public MsoTriState Visible { get { Alive(); return visible; } set { Alive(); visible = value; } }
+        public PpWindowState WindowState { get { Alive(); return windowState; } set { Alive(); windowState = value; } }
+        public SlideShowWindows SlideShowWindows { get { Alive(); return new SlideShowWindows(this); } }
+        public int HWND { get { Alive(); return show == null ? 0 : show.Handle.ToInt32(); } }
+        public string Version { get { Alive(); return "16.0"; } }
+
+        public void Quit()
+        {
+            Alive();
+            if (show != null) show.CloseByCode();
+            lost = true;
+        }
     }
 
     public class Presentations
     {
-        public Presentation Open(string FileName, MsoTriState ReadOnly, MsoTriState Untitled, MsoTriState WithWindow) { throw new NotImplementedException(); }
+        private readonly ApplicationClass app;
+        internal Presentations(ApplicationClass app) { this.app = app; }
+
+        /// <summary>Counts ppt/slides/slideN.xml in the package; anything unreadable fails as PowerPoint does.</summary>
+        public PresentationClass Open(string FileName, MsoTriState ReadOnly, MsoTriState Untitled, MsoTriState WithWindow)
+        {
+            app.Alive();
+            try
+            {
+                using (var zip = new ZipArchive(File.OpenRead(FileName), ZipArchiveMode.Read))
+                {
+                    if (zip.GetEntry("ppt/presentation.xml") == null) throw new InvalidDataException();
+                    int count = zip.Entries.Count(e => Regex.IsMatch(e.FullName, @"^ppt/slides/slide\d+\.xml$"));
+                    return new PresentationClass(app, Path.GetFileName(FileName), count);
+                }
+            }
+            catch (Exception)
+            {
+                throw new COMException("Presentations.Open : PowerPoint could not open the file.", unchecked((int)0x80004005));
+            }
+        }
     }
 
-    public interface Presentation
+    public class PresentationClass
     {
-        SlideShowSettings SlideShowSettings { get; }
-        void Close();
-    }
+        private readonly ApplicationClass app;
+        internal readonly string name;
+        internal readonly int count;
+        private readonly SlideShowSettings settings;
 
-    public class PresentationClass : Presentation
-    {
-        public SlideShowSettings SlideShowSettings { get { throw new NotImplementedException(); } }
-        public void Close() { }
+        internal PresentationClass(ApplicationClass app, string name, int count)
+        {
+            this.app = app; this.name = name; this.count = count;
+            settings = new SlideShowSettings(app, this);
+        }
+
+        public SlideShowSettings SlideShowSettings { get { app.Alive(); return settings; } }
+
+        public void Close()
+        {
+            app.Alive();
+            if (app.show != null && app.show.presentation == this) app.show.CloseByCode();
+        }
     }
 
     public class SlideShowSettings
     {
-        public PpSlideShowType ShowType { get; set; }
-        public MsoTriState LoopUntilStopped { get; set; }
-        public PpSlideShowAdvanceMode AdvanceMode { get; set; }
-        public SlideShowWindow Run() { throw new NotImplementedException(); }
+        private readonly ApplicationClass app;
+        private readonly PresentationClass presentation;
+        private PpSlideShowType showType = PpSlideShowType.ppShowTypeSpeaker;
+        private MsoTriState loop;
+        private PpSlideShowAdvanceMode advance = PpSlideShowAdvanceMode.ppSlideShowManualAdvance;
+
+        internal SlideShowSettings(ApplicationClass app, PresentationClass presentation) { this.app = app; this.presentation = presentation; }
+
+        public PpSlideShowType ShowType { get { app.Alive(); return showType; } set { app.Alive(); showType = value; } }
+        public MsoTriState LoopUntilStopped { get { app.Alive(); return loop; } set { app.Alive(); loop = value; } }
+        public PpSlideShowAdvanceMode AdvanceMode { get { app.Alive(); return advance; } set { app.Alive(); advance = value; } }
+
+        public SlideShowWindow Run()
+        {
+            app.Alive();
+            if (app.show != null) app.show.CloseByCode();
+            app.show = new ShowWindow(app, presentation, showType == PpSlideShowType.ppShowTypeSpeaker, loop == MsoTriState.msoTrue);
+            app.show.Show();
+            app.show.Activate();
+            System.Windows.Forms.Application.DoEvents();
+            return new SlideShowWindow(app);
+        }
     }
 
     public class SlideShowWindows
     {
-        public SlideShowWindow this[int index] { get { throw new NotImplementedException(); } }
+        private readonly ApplicationClass app;
+        internal SlideShowWindows(ApplicationClass app) { this.app = app; }
+
+        public SlideShowWindow this[int index]
+        {
+            get
+            {
+                app.Alive();
+                if (index != 1 || app.show == null)
+                    throw new COMException("SlideShowWindows.Item : Integer out of range. " + index + " is not in the valid range.", unchecked((int)0x80004005));
+                return new SlideShowWindow(app);
+            }
+        }
     }
 
     public class SlideShowWindow
     {
-        public SlideShowView View { get { throw new NotImplementedException(); } }
+        private readonly ApplicationClass app;
+        internal SlideShowWindow(ApplicationClass app) { this.app = app; }
+
+        public SlideShowView View { get { return new SlideShowView(Current(app)); } }
+
+        internal static ShowWindow Current(ApplicationClass app)
+        {
+            app.Alive();
+            if (app.show == null) throw new COMException("SlideShowWindow : The slide show has ended.", unchecked((int)0x80004005));
+            return app.show;
+        }
     }
 
     public class SlideShowView
     {
-        public Slide Slide { get { throw new NotImplementedException(); } }
-        public PpSlideShowState State { get { throw new NotImplementedException(); } }
-        public void Next() { }
-        public void Previous() { }
+        private readonly ShowWindow show;
+        internal SlideShowView(ShowWindow show) { this.show = show; }
+
+        public Slide Slide
+        {
+            get
+            {
+                Live();
+                if (show.done) throw new COMException("SlideShowView.Slide : No slide is currently in view.", unchecked((int)0x80004005));
+                return new Slide(show.app);
+            }
+        }
+        public PpSlideShowState State { get { Live(); return show.done ? PpSlideShowState.ppSlideShowDone : PpSlideShowState.ppSlideShowRunning; } }
+        public void Next() { Live(); show.Next(); }
+        public void Previous() { Live(); show.Previous(); }
+
+        private void Live() { if (SlideShowWindow.Current(show.app) != show) throw new COMException("SlideShowView : The slide show has ended.", unchecked((int)0x80004005)); }
     }
 
     public class Slide
     {
-        public Application Application { get { throw new NotImplementedException(); } }
+        private readonly ApplicationClass app;
+        internal Slide(ApplicationClass app) { this.app = app; }
+        public Application Application { get { app.Alive(); return app; } }
+    }
+
+    /// <summary>The show window: full screen for the speaker type, a normal window otherwise.</summary>
+    internal class ShowWindow : Form
+    {
+        internal readonly ApplicationClass app;
+        internal readonly PresentationClass presentation;
+        private readonly bool loop;
+        internal int slide = 1;
+        internal bool done;
+        private bool byCode;
+
+        internal ShowWindow(ApplicationClass app, PresentationClass presentation, bool fullScreen, bool loop)
+        {
+            this.app = app; this.presentation = presentation; this.loop = loop;
+            done = presentation.count == 0;
+            Text = "PowerPoint スライド ショー - [" + presentation.name + "]";
+            DoubleBuffered = true;
+            ResizeRedraw = true;
+            if (fullScreen)
+            {
+                FormBorderStyle = FormBorderStyle.None;
+                StartPosition = FormStartPosition.Manual;
+                Bounds = Screen.PrimaryScreen.Bounds;
+            }
+            else
+            {
+                StartPosition = FormStartPosition.CenterScreen;
+                ClientSize = new Size(720, 540);
+            }
+        }
+
+        internal void Next()
+        {
+            if (done) { Close(); return; }     // a click on the end screen leaves the show
+            if (slide < presentation.count) slide++;
+            else if (loop) slide = 1;
+            else done = true;
+            Invalidate();
+        }
+
+        internal void Previous()
+        {
+            if (done) done = presentation.count == 0;
+            else if (slide > 1) slide--;
+            Invalidate();
+        }
+
+        internal void CloseByCode()
+        {
+            byCode = true;
+            Close();
+        }
+
+        protected override void OnFormClosed(FormClosedEventArgs e)
+        {
+            base.OnFormClosed(e);
+            if (app.show == this) app.show = null;
+            if (!byCode) app.Lost();            // the user ended the show: PowerPoint is gone for the caller
+        }
+
+        protected override void OnMouseClick(MouseEventArgs e)
+        {
+            base.OnMouseClick(e);
+            if (e.Button == MouseButtons.Left) Next();
+        }
+
+        protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
+        {
+            switch (keyData)
+            {
+                case Keys.Right: case Keys.Down: case Keys.PageDown: case Keys.Space: case Keys.Enter: Next(); return true;
+                case Keys.Left: case Keys.Up: case Keys.PageUp: case Keys.Back: Previous(); return true;
+                case Keys.Escape: Close(); return true;
+            }
+            return base.ProcessCmdKey(ref msg, keyData);
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            var g = e.Graphics;
+            var fmt = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
+            if (done)
+            {
+                g.Clear(Color.Black);
+                using (var f = new Font(FontFamily.GenericSansSerif, 14))
+                    g.DrawString("スライド ショーの最後です。クリックすると終了します。", f, Brushes.White, new RectangleF(0, 0, ClientSize.Width, ClientSize.Height / 6f), fmt);
+                return;
+            }
+            g.Clear(Color.White);
+            using (var f = new Font(FontFamily.GenericSansSerif, Math.Max(12, ClientSize.Height / 6f), GraphicsUnit.Pixel))
+                g.DrawString(slide + " / " + presentation.count, f, Brushes.Black, ClientRectangle, fmt);
+        }
     }
 }

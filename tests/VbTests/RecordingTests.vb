@@ -1,0 +1,175 @@
+''' <summary>
+''' Recording jobs M4-M9 through PHARDISPMAIN as the program joins them (start-up check passed by
+''' the login dialog's trial button), and the branches they rest on. Needs MONO_IOMAP=all.
+''' </summary>
+Public Class RecordingTests
+    Implements IDisposable
+
+    Private Const App As String = "PHARDISPMAIN"
+    Private Shared ReadOnly Sections As String() = {"FILEINFO", "RECSETTING"}
+    Private ReadOnly saved As New Dictionary(Of String, String(,))
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "rectest_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly cwd As String = Environment.CurrentDirectory
+    Private ReadOnly ans As New DialogAnswerer()
+    Private ReadOnly during As New Script()
+    Private main As VelleTix_Main.PHARDISPMAIN
+
+    Public Sub New()
+        Directory.CreateDirectory(dir)
+        For Each s In Sections
+            saved(s) = GetAllSettings(App, s)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        during.Dispose()
+        ans.Dispose()
+        If main IsNot Nothing Then main.Dispose()
+        For Each f In Application.OpenForms.Cast(Of Form)().ToArray()
+            f.Dispose()
+        Next
+        Environment.CurrentDirectory = cwd
+        For Each s In Sections
+            Try
+                DeleteSetting(App, s)
+            Catch
+            End Try
+            If saved(s) IsNot Nothing Then
+                For i = 0 To saved(s).GetUpperBound(0)
+                    SaveSetting(App, s, saved(s)(i, 0), saved(s)(i, 1))
+                Next
+            End If
+        Next
+        Try
+            Directory.Delete(dir, True)
+        Catch
+        End Try
+    End Sub
+
+    ' ---- helpers ----
+
+    ''' <summary>Opens the main form past the start-up check: the login dialog's trial button.</summary>
+    Private Sub OpenMain()
+        ans.Handle(Sub(f) Ctl(Of Button)(f, "btn_Demo").PerformClick()).Click("OK")
+        main = New VelleTix_Main.PHARDISPMAIN()
+        main.Show()
+        Assert.Equal(0, ans.Pending)
+        Ctl(Of Button)(main, "CBtn_SetupDisp").PerformClick()      ' detail layout
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return DirectCast(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Sub Click(ByVal name As String)
+        Ctl(Of Button)(main, name).PerformClick()
+    End Sub
+
+    Private Sub SetPaths(ByVal ppt As String, ByVal avi As String, Optional ByVal flv As String = "")
+        Ctl(Of Control)(main, "CTxt_File_Input").Text = ppt
+        Ctl(Of Control)(main, "CTxt_File_Output").Text = avi
+        Ctl(Of Control)(main, "CTxt_FLVFile_Output").Text = flv
+    End Sub
+
+    Private Function P(ByVal name As String) As String
+        Return Path.Combine(dir, name)
+    End Function
+
+    ''' <summary>A presentation package with the given number of slides.</summary>
+    Private Function MakePptx(ByVal name As String, ByVal slides As Integer) As String
+        Using z As New IO.Compression.ZipArchive(File.Create(P(name)), IO.Compression.ZipArchiveMode.Create)
+            Dim parts As New List(Of String) From {"[Content_Types].xml", "ppt/presentation.xml"}
+            For i = 1 To slides
+                parts.Add("ppt/slides/slide" & i & ".xml")
+            Next
+            For Each part In parts
+                Using w As New StreamWriter(z.CreateEntry(part).Open())
+                    w.Write("<?xml version=""1.0""?><x/>")
+                End Using
+            Next
+        End Using
+        Return P(name)
+    End Function
+
+    Private Shared Sub WaitFor(ByVal cond As Func(Of Boolean), ByVal seconds As Integer)
+        Dim limit = DateTime.Now.AddSeconds(seconds)
+        While Not cond()
+            If DateTime.Now > limit Then Throw New TimeoutException()
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Private Shared Function Open(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
+    End Function
+
+    ''' <summary>Acts on non-modal windows while a job runs; each step waits for its condition.</summary>
+    Private Class Script
+        Implements IDisposable
+        Private ReadOnly steps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
+        Private WithEvents tim As New Timer() With {.Interval = 250}
+        Private busy As Boolean
+
+        Public Sub New()
+            tim.Start()
+        End Sub
+
+        Public Function [When](ByVal cond As Func(Of Boolean), ByVal act As Action) As Script
+            steps.Enqueue(Tuple.Create(cond, act))
+            Return Me
+        End Function
+
+        Public ReadOnly Property Pending As Integer
+            Get
+                Return steps.Count
+            End Get
+        End Property
+
+        Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs) Handles tim.Tick
+            If busy OrElse steps.Count = 0 OrElse Not steps.Peek().Item1.Invoke() Then Return
+            busy = True
+            Try
+                steps.Dequeue().Item2.Invoke()
+            Finally
+                busy = False
+            End Try
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            tim.Dispose()
+        End Sub
+    End Class
+
+    ' ---- the branches the jobs rest on ----
+
+    ''' <summary>
+    ''' Empty name, missing file and wrong extension in PptCapture (after CheckPptStart has found
+    ''' PowerPoint 11 or later through CreateObject), the FLV conversion and the WAV merge.
+    ''' </summary>
+    <Fact>
+    Public Sub Checks_AnswerEmptyMissingAndWrongNames()
+        OpenMain()
+        Dim ppt = MakePptx("talk.pptx", 3)
+        File.WriteAllText(P("old.avi"), "x")
+        Dim cases As String()() = {
+            New String() {"CBtn_Slide_Capt_Start", "", P("a.avi"), "", "OK", "PowerPointファイル名を指定してください。"},
+            New String() {"CBtn_Slide_Capt_Start", P("none.pptx"), P("a.avi"), "", "OK", "PowerPointファイルが存在しません。"},
+            New String() {"CBtn_Slide_Capt_Start", ppt, P("a.mp4"), "", "No", "録画(AVI)ファイルの拡張子は .avi で無いと出力出来ません。"},
+            New String() {"CBtn_Exec_ffmpeg", ppt, "", "", "OK", "録画(AVI)ファイル名を指定してください。"},
+            New String() {"CBtn_Exec_ffmpeg", ppt, P("none.avi"), P("a.flv"), "OK", "録画(AVI)ファイルが存在しません。"},
+            New String() {"CBtn_Exec_ffmpeg", ppt, P("old.avi"), P("a.mp4"), "OK", "指定の動画(FLV)ファイル名はFLVファイルではありません。"},
+            New String() {"CBtn_Exec_ffmpeg_merge", ppt, "", "", "OK", "録画(AVI)ファイル名を指定してください。"},
+            New String() {"CBtn_Exec_ffmpeg_merge", ppt, P("none.avi"), "", "OK", "録画(AVI)ファイルが存在しません。"},
+            New String() {"CBtn_Exec_ffmpeg_merge", ppt, P("old.mp4"), "", "OK", "指定の録画(AVI)ファイル名はAVIファイルではありません。"}}
+        For Each c In cases
+            SetPaths(c(1), c(2), c(3))
+            ans.Click(c(4))
+            Click(c(0))
+            Assert.Equal(0, ans.Pending)
+            Assert.StartsWith(c(5), ans.Messages.Last())
+        Next
+        Assert.False(File.Exists(P("a.avi")))
+    End Sub
+
+End Class
