@@ -338,8 +338,8 @@ Public Class CTextCell
     ''' next edit.
     ''' </summary>
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-        ' 編集コントロールの初期化をベースクラスで実行します。 
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' The base DataGridViewTextBoxCell is not called: under Mono it swaps in its own text box
+        ' and disposes the CTextEditingControl. DataGridView.BeginEdit sets the value and style.
 
         ' 編集コントロールのインスタンスを格納します。 
         Dim column As CTextColumn = CType(Me.DataGridView.Columns(Me.ColumnIndex), CTextColumn)
