@@ -48,17 +48,19 @@ Public Class RecordingTests
 
     ' ---- helpers ----
 
-    ''' <summary>Opens the main form past the start-up check: the login dialog's trial button.</summary>
+    ''' <summary>Opens the main form past the start-up check (trial button), in the detail layout.</summary>
     Private Sub OpenMain()
-        ans.Handle(Sub(f) Ctl(Of Button)(f, "btn_Demo").PerformClick()).Click("OK")
-        main = New VelleTix_Main.PHARDISPMAIN()
-        main.Show()
+        main = MainFormTests.OpenInTrial(ans)
         Assert.Equal(0, ans.Pending)
-        Ctl(Of Button)(main, "CBtn_SetupDisp").PerformClick()      ' detail layout
+        Click("CBtn_SetupDisp")
     End Sub
 
     Private Shared Function Ctl(Of T As Control)(ByVal f As Control, ByVal name As String) As T
-        Return DirectCast(f.Controls.Find(name, True)(0), T)
+        Return MainFormTests.Ctl(Of T)(f, name)
+    End Function
+
+    Private Function Txt(ByVal name As String) As Control
+        Return Ctl(Of Control)(main, name)
     End Function
 
     Private Sub Click(ByVal name As String)
@@ -66,9 +68,9 @@ Public Class RecordingTests
     End Sub
 
     Private Sub SetPaths(ByVal ppt As String, ByVal avi As String, Optional ByVal flv As String = "")
-        Ctl(Of Control)(main, "CTxt_File_Input").Text = ppt
-        Ctl(Of Control)(main, "CTxt_File_Output").Text = avi
-        Ctl(Of Control)(main, "CTxt_FLVFile_Output").Text = flv
+        Txt("CTxt_File_Input").Text = ppt
+        Txt("CTxt_File_Output").Text = avi
+        Txt("CTxt_FLVFile_Output").Text = flv
     End Sub
 
     Private Function P(ByVal name As String) As String
@@ -89,6 +91,23 @@ Public Class RecordingTests
             Next
         End Using
         Return P(name)
+    End Function
+
+    ''' <summary>Answers Mono's file dialog as a user would: notes the name it suggests, types a
+    ''' path (or keeps the suggestion) and presses Open/Save.</summary>
+    Private Shared Function FileDialogAnswer(ByVal typed As String, ByVal shown As List(Of String)) As Action(Of Form)
+        Return Sub(f)
+                   Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                   Dim t = f.GetType()
+                   While t.GetField("owner", flags) Is Nothing
+                       t = t.BaseType
+                   End While
+                   Dim dlg = t.GetField("owner", flags).GetValue(f)
+                   Dim name = DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox)
+                   shown.Add(name.Text)
+                   If typed IsNot Nothing Then name.Text = typed
+                   DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+               End Sub
     End Function
 
     Private Shared Sub WaitFor(ByVal cond As Func(Of Boolean), ByVal seconds As Integer)
@@ -140,6 +159,24 @@ Public Class RecordingTests
             tim.Dispose()
         End Sub
     End Class
+
+    ' ---- the jobs ----
+
+    <Fact>
+    Public Sub M4_FileChoicesNameTheAviAfterThePowerPointAndTheFlvAfterTheAvi()
+        OpenMain()
+        Dim ppt = MakePptx("talk.pptx", 1)
+        Dim shown As New List(Of String)
+        ans.Handle(FileDialogAnswer(ppt, shown)).Handle(FileDialogAnswer(Nothing, shown)).Handle(FileDialogAnswer(Nothing, shown))
+        Click("CBtn_Sel_File_Input")
+        Click("CBtn_Sel_File_Output")
+        Click("CBtn_Sel_FLVFile_Output")
+        Assert.Equal(0, ans.Pending)
+        Assert.Equal({"talk.avi", "talk.flv"}, shown.Skip(1))
+        Assert.Equal(ppt, Txt("CTxt_File_Input").Text)
+        Assert.Equal(P("talk.avi"), Txt("CTxt_File_Output").Text)
+        Assert.Equal(P("talk.flv"), Txt("CTxt_FLVFile_Output").Text)
+    End Sub
 
     ' ---- the branches the jobs rest on ----
 
