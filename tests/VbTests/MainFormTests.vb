@@ -147,4 +147,18 @@ Public Class MainFormTests
             Assert.Equal("123", grid(0, 0).Value)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub M11_CloseAsksForConfirmation()
+        Using dlg As New DialogAnswerer
+            Dim main = OpenInTrial(dlg)
+            dlg.Click("No")
+            Ctl(Of Button)(main, "CBtn_Close").PerformClick()
+            Assert.Equal("終了します。よろしいですか？", dlg.Messages.Last())
+            Assert.False(main.IsDisposed)
+            dlg.Click("Yes")
+            Ctl(Of Button)(main, "CBtn_Close").PerformClick()
+            Assert.True(main.IsDisposed)
+        End Using
+    End Sub
 End Class
