@@ -110,6 +110,14 @@ Public Class RecordingTests
                End Sub
     End Function
 
+    ''' <summary>
+    ''' The code leaves the open dialog's folder to Mono, which warns in a box when the folder it
+    ''' remembers is gone (an earlier test's): start it in the test folder, as a user would go there.
+    ''' </summary>
+    Private Sub StartOpenDialogHere()
+        DirectCast(main.GetType().GetProperty("Dlg_OpenFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), OpenFileDialog).InitialDirectory = dir
+    End Sub
+
     Private Shared Sub WaitFor(ByVal cond As Func(Of Boolean), ByVal seconds As Integer)
         Dim limit = DateTime.Now.AddSeconds(seconds)
         While Not cond()
@@ -119,6 +127,22 @@ Public Class RecordingTests
         End While
     End Sub
 
+    ''' <summary>The stand-in PowerPoint's show window, once it is up.</summary>
+    Private Shared Function Show() As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text.StartsWith("PowerPoint スライド ショー"))
+    End Function
+
+    ''' <summary>A real click (XTest) at the middle of a window.</summary>
+    Private Shared Sub ClickOn(ByVal f As Form)
+        Dim r = f.RectangleToScreen(f.ClientRectangle)
+        Process.Start("xdotool", String.Format("mousemove {0} {1} click 1", r.X + r.Width \ 2, r.Y + r.Height \ 2)).WaitForExit()
+    End Sub
+
+    Private Function Recorded(ByVal body As String) As Boolean
+        Return File.Exists(P(body & ".avi")) AndAlso New FileInfo(P(body & ".avi")).Length > 0 AndAlso
+               File.Exists(P(body & ".jpg")) AndAlso Not File.Exists(P(body & ".wav"))
+    End Function
+
     Private Shared Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
     End Function
@@ -126,16 +150,18 @@ Public Class RecordingTests
     ''' <summary>Acts on non-modal windows while a job runs; each step waits for its condition.</summary>
     Private Class Script
         Implements IDisposable
-        Private ReadOnly steps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
-        Private WithEvents tim As New Timer() With {.Interval = 250}
+        Private ReadOnly steps As New Queue(Of Tuple(Of Func(Of Boolean), Action, Double))
+        Private WithEvents tim As New Timer() With {.Interval = 100}
         Private busy As Boolean
+        Private last As DateTime = DateTime.Now
 
         Public Sub New()
             tim.Start()
         End Sub
 
-        Public Function [When](ByVal cond As Func(Of Boolean), ByVal act As Action) As Script
-            steps.Enqueue(Tuple.Create(cond, act))
+        ''' <summary>Runs act once cond holds and at least seconds have passed since the last step.</summary>
+        Public Function [When](ByVal cond As Func(Of Boolean), ByVal act As Action, Optional ByVal seconds As Double = 0) As Script
+            steps.Enqueue(Tuple.Create(cond, act, seconds))
             Return Me
         End Function
 
@@ -146,11 +172,12 @@ Public Class RecordingTests
         End Property
 
         Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs) Handles tim.Tick
-            If busy OrElse steps.Count = 0 OrElse Not steps.Peek().Item1.Invoke() Then Return
+            If busy OrElse steps.Count = 0 OrElse (DateTime.Now - last).TotalSeconds < steps.Peek().Item3 OrElse Not steps.Peek().Item1.Invoke() Then Return
             busy = True
             Try
                 steps.Dequeue().Item2.Invoke()
             Finally
+                last = DateTime.Now
                 busy = False
             End Try
         End Sub
@@ -167,6 +194,7 @@ Public Class RecordingTests
         OpenMain()
         Dim ppt = MakePptx("talk.pptx", 1)
         Dim shown As New List(Of String)
+        StartOpenDialogHere()
         ans.Handle(FileDialogAnswer(ppt, shown)).Handle(FileDialogAnswer(Nothing, shown)).Handle(FileDialogAnswer(Nothing, shown))
         Click("CBtn_Sel_File_Input")
         Click("CBtn_Sel_File_Output")
@@ -176,6 +204,58 @@ Public Class RecordingTests
         Assert.Equal(ppt, Txt("CTxt_File_Input").Text)
         Assert.Equal(P("talk.avi"), Txt("CTxt_File_Output").Text)
         Assert.Equal(P("talk.flv"), Txt("CTxt_FLVFile_Output").Text)
+    End Sub
+
+    ''' <summary>Auto start in the compact layout: a full-screen show clicked through to its end.</summary>
+    <Fact>
+    Public Sub M5_AutoRecordingOfAFullScreenShowEndsWithTheShow()
+        main = MainFormTests.OpenInTrial(ans)
+        Dim ppt = MakePptx("talk.pptx", 3)
+        StartOpenDialogHere()
+        ans.Handle(FileDialogAnswer(ppt, New List(Of String))).Handle(Sub(f)
+                                                                         Ctl(Of RadioButton)(f, "Radio_ScreenMode_1").Checked = True
+                                                                         Ctl(Of Button)(f, "CBtn_Slide_Capt_Start").PerformClick()
+                                                                     End Sub).Click("OK").Click("No")
+        For i = 1 To 4
+            during.When(Function() ans.Pending = 1 AndAlso Show() IsNot Nothing, Sub() ClickOn(Show()), 1.5)
+        Next
+        Click("CBtn_Slide_FileSelAutoStart")
+        Assert.Equal(0, ans.Pending)
+        Assert.StartsWith("スライドショー録画完了しました。", ans.Messages.Last())
+        Assert.Equal(P("talk.avi"), Txt("CTxt_File_Output").Text.Replace("\", "/"))
+        Assert.True(Recorded("talk"))
+        Assert.Null(Show())
+    End Sub
+
+    ''' <summary>
+    ''' Manual start of a windowed show: the selector resizes it to 800x600, the SlideCtrl bar
+    ''' moves the slides, pauses, resumes and stops the recording.
+    ''' </summary>
+    <Fact>
+    Public Sub M6_ManualRecordingOfAWindowedShowStopsFromTheSlideCtrlBar()
+        OpenMain()
+        SetPaths(MakePptx("talk.pptx", 3), P("talk.avi"))
+        Dim size As String = Nothing, slides As New List(Of String)
+        ans.Handle(Sub(f) Ctl(Of Button)(f, "CBtn_Slide_Capt_Start").PerformClick()) _
+           .Handle(Sub(f)
+                       Ctl(Of Button)(f, "CBtn_WinAdjust").PerformClick()
+                       WaitFor(Function() Ctl(Of Label)(f, "Lbl_ppt_size").Text = "800x600", 5)
+                       Ctl(Of Button)(f, "CBtn_Yes").PerformClick()
+                   End Sub).Click("No")
+        Dim bar = Function() Open(Of VelleTix_Main.PharDispSlideCtrl)()
+        Dim press = Sub(b As String) Ctl(Of Button)(bar(), b).PerformClick()
+        during.When(Function() bar() IsNot Nothing, Sub() press("CBtn_Slide_Next"), 1) _
+              .When(Function() True, Sub() press("CBtn_Pause"), 1) _
+              .When(Function() True, Sub() slides.Add(Ctl(Of Button)(bar(), "CBtn_Pause").Text), 1) _
+              .When(Function() True, Sub() press("CBtn_Pause"), 0.5) _
+              .When(Function() True, Sub() press("CBtn_Slide_Back"), 1) _
+              .When(Function() True, Sub() press("CBtn_Stop"), 1)
+        Click("CBtn_Slide_Capt_Start")
+        Assert.Equal(0, ans.Pending)
+        Assert.StartsWith("スライドショーが途中終了/停止しましたので録画を終了しました。", ans.Messages.Last())
+        Assert.Equal({"● 録画再開"}, slides)
+        Assert.True(Recorded("talk"))
+        Assert.Null(Show())
     End Sub
 
     ' ---- the branches the jobs rest on ----
