@@ -143,6 +143,26 @@ Public Class RecordingTests
                File.Exists(P(body & ".jpg")) AndAlso Not File.Exists(P(body & ".wav"))
     End Function
 
+    ''' <summary>Runs Debian's ffmpeg tools (test data and checks).</summary>
+    Private Shared Function Run(ByVal exe As String, ByVal args As String) As String
+        Dim si As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using pr = Process.Start(si)
+            Dim out = pr.StandardOutput.ReadToEnd()
+            pr.WaitForExit()
+            Return out
+        End Using
+    End Function
+
+    Private Function MakeAvi(ByVal name As String, ByVal seconds As Integer) As String
+        Run("ffmpeg", "-y -loglevel error -f lavfi -i testsrc=duration=" & seconds & ":size=640x480:rate=25 -c:v mjpeg """ & P(name) & """")
+        Return P(name)
+    End Function
+
+    ''' <summary>The kinds of stream in a media file, e.g. "video,audio".</summary>
+    Private Shared Function Streams(ByVal file As String) As String
+        Return String.Join(",", Run("ffprobe", "-v error -show_entries stream=codec_type -of csv=p=0 """ & file & """").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Function
+
     Private Shared Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
     End Function
@@ -258,6 +278,39 @@ Public Class RecordingTests
         Assert.Null(Show())
     End Sub
 
+    ''' <summary>AVI to FLV: a conversion to its end, then one cancelled from the progress window.</summary>
+    <Fact>
+    Public Sub M7_ConversionToFlvRunsFfmpegAndCancels()
+        OpenMain()
+        SetPaths("", MakeAvi("talk.avi", 2), P("talk.flv"))
+        ans.Click("Yes").Click("OK")
+        Click("CBtn_Exec_ffmpeg")
+        Assert.Equal("録画(AVI)→動画(FLV)変換処理が正常に終了しました。", ans.Messages.Last())
+        Assert.Equal("video", Streams(P("talk.flv")))
+
+        SetPaths("", MakeAvi("long.avi", 120), P("long.flv"))
+        ans.Click("Yes").Click("Yes").Click("OK")
+        during.When(Function() Open(Of ContCtrlLIB.NowWorkingDlgForm)() IsNot Nothing,
+                    Sub() Ctl(Of Button)(Open(Of ContCtrlLIB.NowWorkingDlgForm)(), "CB_Cancel").PerformClick(), 1.5)
+        Click("CBtn_Exec_ffmpeg")
+        Assert.Equal(0, ans.Pending)
+        Assert.Equal({"キャンセルしてよろしいですか？", "録画(AVI)→動画(FLV)変換処理はキャンセルされました。"}, ans.Messages.Skip(ans.Messages.Count - 2))
+        Assert.Null(Open(Of ContCtrlLIB.NowWorkingDlgForm)())
+    End Sub
+
+    ''' <summary>The WAV merge button: the AVI gets the sound, the work file and the WAV go.</summary>
+    <Fact>
+    Public Sub M8_MergeButtonPutsTheWavIntoTheAvi()
+        OpenMain()
+        SetPaths("", MakeAvi("talk.avi", 2))
+        Run("ffmpeg", "-y -loglevel error -f lavfi -i sine=duration=2 """ & P("talk.wav") & """")
+        ans.Click("Yes").Click("OK")
+        Click("CBtn_Exec_ffmpeg_merge")
+        Assert.Equal("音声ファイル結合が正常に終了しました。", ans.Messages.Last())
+        Assert.Equal("video,audio", Streams(P("talk.avi")))
+        Assert.False(File.Exists(P("talk.wav")) OrElse File.Exists(P("PSAviWork_talk.avi")))
+    End Sub
+
     ' ---- the branches the jobs rest on ----
 
     ''' <summary>
@@ -287,6 +340,20 @@ Public Class RecordingTests
             Assert.StartsWith(c(5), ans.Messages.Last())
         Next
         Assert.False(File.Exists(P("a.avi")))
+    End Sub
+
+    ''' <summary>A merge that fails (the WAV holds no sound) puts the original AVI back.</summary>
+    <Fact>
+    Public Sub MergeFailureRestoresTheAvi()
+        OpenMain()
+        Dim avi = MakeAvi("talk.avi", 1), before = File.ReadAllBytes(avi)
+        File.WriteAllText(P("talk.wav"), "no sound")
+        SetPaths("", avi)
+        ans.Click("Yes").Click("OK")
+        Click("CBtn_Exec_ffmpeg_merge")
+        Assert.StartsWith("音声ファイル結合処理に失敗しました。", ans.Messages.Last())
+        Assert.Equal(before, File.ReadAllBytes(avi))
+        Assert.False(File.Exists(P("PSAviWork_talk.avi")))
     End Sub
 
 End Class
