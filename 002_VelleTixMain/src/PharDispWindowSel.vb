@@ -302,7 +302,7 @@ Public Class PharDispWindowSel
             Return
         End If
 
-        g = System.Drawing.Graphics.FromHdcInternal(DestDC)
+        g = System.Drawing.Graphics.FromHdc(DestDC)
 
         '描画
         g.DrawRectangle(p, r1.left, r1.top, r1.right - r1.left, r1.bottom - r1.top)
