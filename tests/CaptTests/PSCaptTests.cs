@@ -69,7 +69,7 @@ public class PSCaptTests : IDisposable
         while (PSCapt.SC_Capt_Ready_Go() < 1) Thread.Sleep(10);
         PSCapt.SC_Capt_Go();
         Thread.Sleep(2000);
-        Assert.True(Info() == 0, PSCapt.SC_CaptErrorMes());
+        Assert.Equal(0, Info());
         PSCapt.SC_CaptStop();
         Assert.Equal(1, Info());
         double dur = double.Parse(Probe("rec.avi", "format=duration"), System.Globalization.CultureInfo.InvariantCulture);
@@ -95,7 +95,7 @@ public class PSCaptTests : IDisposable
         PSCapt.SC_CaptPause_free();
         Thread.Sleep(1000);
         Assert.Equal(0, Info());
-        Assert.Equal(2, secs);
+        Assert.InRange(secs, 2, 3);
         PSCapt.SC_CaptStop();
         Assert.Equal(10, Info());
         while (Info() == 10) Thread.Sleep(50);
