@@ -118,7 +118,7 @@ namespace PharCaptMain
             {
                 encoder = StartFfmpeg("-y -loglevel error -f rawvideo -pix_fmt bgr24 -s " + frameSize.Width + "x" + frameSize.Height +
                                       " -r " + PSCapt.frameRate + " -i - -c:v mpeg4 -q:v 4 -g " + Math.Max(1, keyframeEvery) +
-                                      " -pix_fmt yuv420p \"" + aviPath + "\"", true);
+                                      " -pix_fmt yuv420p -flush_packets 1 \"" + aviPath + "\"", true);
             }
             catch (Exception ex)
             {
