@@ -54,7 +54,7 @@ namespace PharCaptMain
         static readonly Stopwatch recWatch = new Stopwatch();   // 録画時間(一時停止中は止まる)
 
         /// <summary>
-        /// Prepares a recording of window hwnd into aviName (bare names resolve against the
+        /// Prepares a recording of window hwnd into aviFileName (bare names resolve against the
         /// current directory). Fills the capture rectangle in screen coordinates and returns 0,
         /// or 1 with the reason in SC_CaptErrorMes.
         /// </summary>
