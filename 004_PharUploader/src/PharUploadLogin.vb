@@ -193,7 +193,7 @@ Public Class PharUploadLogin
             Dim encode As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-8")
             Dim formdata As String = "id=" & id & "&passwd=" & passwd
             Dim postString As String = System.Web.HttpUtility.UrlEncode(formdata, encode)
-            Dim req As HttpWebRequest = PharUploaderCommon.createRequest("https://service.example/elassist/member/pharstudio_login.php", formdata, m_proxy, m_Cookie)
+            Dim req As HttpWebRequest = PharUploaderCommon.createRequest(PharUploaderCommon.URL_LOGIN, formdata, m_proxy, m_Cookie)
             Dim res As HttpWebResponse = CType(req.GetResponse, HttpWebResponse)
             '正常なら
             'response = 成功します。
@@ -271,7 +271,7 @@ Public Class PharUploadLogin
             Dim encode As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-8")
             Dim formdata As String = "id=dam&passwd=dam"
             Dim postString As String = System.Web.HttpUtility.UrlEncode(formdata, encode)
-            Dim req As HttpWebRequest = PharUploaderCommon.createRequest("https://service.example/elassist/member/pharstudio_login.php", formdata, m_proxy, m_Cookie)
+            Dim req As HttpWebRequest = PharUploaderCommon.createRequest(PharUploaderCommon.URL_LOGIN, formdata, m_proxy, m_Cookie)
             Dim res As HttpWebResponse = CType(req.GetResponse, HttpWebResponse)
             Dim resStream As System.IO.Stream = res.GetResponseStream
             Dim sr As New System.IO.StreamReader(resStream, encode)

@@ -335,7 +335,7 @@ Public Class PharUploader
             'WebRequestの作成
             Dim req As System.Net.HttpWebRequest
             req = CType(System.Net.WebRequest.Create( _
-                "https://elearning.example/elassist/member/pharstudio_regist.php"), System.Net.HttpWebRequest)
+                PharUploaderCommon.URL_CONTENTSREGIST), System.Net.HttpWebRequest)
             req.Method = "POST"
             req.ContentType = "multipart/form-data; boundary=" + boundary
             req.Proxy = m_proxy
@@ -420,7 +420,7 @@ Public Class PharUploader
         Dim resHttpText As String = ""
         Dim res As Boolean
         Dim urlPath As String
-        urlPath = "https://elearning.example/elassist/member/pharstudio_delete.php"
+        urlPath = PharUploaderCommon.URL_DELETE
         reqParameter = "contentsid=" & contentsid
         res = PharUploaderCommon.getHttpResponseStr(urlPath, reqParameter, m_proxy, m_Cookie, resHttpText, msg)
         If res = True Then
@@ -512,7 +512,7 @@ Public Class PharUploader
         Dim ret As Boolean
 
         Try
-            ret = PharUploaderCommon.getHttpResponseStrMultiForm("https://elearning.example/elassist/member/pharstudio_flvupload.php", _
+            ret = PharUploaderCommon.getHttpResponseStrMultiForm(PharUploaderCommon.URL_UPLOAD, _
                                                                  "", m_proxy, m_Cookie, ret_str, msg, filePath, contentsid & Ext, True, Me, "アップロード中", 43200000)
             If ret = False Then
                 Return False
@@ -800,7 +800,7 @@ Public Class PharUploader
             Dim reqParameter_enc As String = System.Web.HttpUtility.UrlEncode(reqParameter, encoding)
             'WebRequestの作成
 
-            Dim req As System.Net.HttpWebRequest = PharUploaderCommon.createRequest("https://elearning.example/elassist/member/pharstudio_getgroup.php", reqParameter, m_proxy, m_Cookie)
+            Dim req As System.Net.HttpWebRequest = PharUploaderCommon.createRequest(PharUploaderCommon.URL_GETGROUP, reqParameter, m_proxy, m_Cookie)
             'サーバーからの応答を受信するためのWebResponseを取得
             Dim res As System.Net.HttpWebResponse = CType(req.GetResponse(), System.Net.HttpWebResponse)
             'URLをダウンロードするためのストリームを取得
@@ -893,7 +893,7 @@ Public Class PharUploader
             Dim reqParameter_enc As String = System.Web.HttpUtility.UrlEncode(reqParameter, encoding)
             'WebRequestの作成
 
-            Dim req As System.Net.HttpWebRequest = PharUploaderCommon.createRequest("https://elearning.example/elassist/member/pharstudio_getcategory.php", reqParameter, m_proxy, m_Cookie)
+            Dim req As System.Net.HttpWebRequest = PharUploaderCommon.createRequest(PharUploaderCommon.URL_GETCATEGORY, reqParameter, m_proxy, m_Cookie)
             'サーバーからの応答を受信するためのWebResponseを取得
             Dim res As System.Net.HttpWebResponse = CType(req.GetResponse(), System.Net.HttpWebResponse)
             'URLをダウンロードするためのストリームを取得

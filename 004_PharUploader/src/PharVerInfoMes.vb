@@ -24,13 +24,13 @@ Public Class PharVerInfoMes
                          ) Handles jaltanex_link.LinkClicked
 
         Try
-            Process.Start("https://download.example/elassist/cntmng/download_velletix.php")
+            Process.Start(PharUploaderCommon.URL_INFOVELLETIX)
             jaltanex_link.LinkVisited = True
         Catch
 
             'ブラウザが起動出来ない場合はメッセージ表示
             C_MSGBOX("ブラウザが起動しませんでした。" & vbCrLf _
-                    & "(URL) https://download.example/elassist/cntmng/download_velletix.php" & vbCrLf _
+                    & "(URL) " & PharUploaderCommon.URL_INFOVELLETIX & vbCrLf _
                     & Err.Description, "E", 0, MsgBoxStyle.OkOnly)
         End Try
     End Sub
