@@ -31,7 +31,7 @@ start)
     host="$(grep -o 'URL_LOGIN As String = "https://[^/"]*' "$here/../../004_PharUploader/src/PharUploaderCommon.vb" | sed 's|.*https://||')"
     if [ ! -f "$certs/portal.crt" ]; then
         mkdir -p "$certs"
-        openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=VelleTix portal stand-in CA" \
+        openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=VelleTix portal stand-in CA $(date +%s)" \
             -addext "basicConstraints=critical,CA:TRUE" -addext "keyUsage=critical,keyCertSign,cRLSign" \
             -keyout "$certs/ca.key" -out "$certs/ca.crt" 2>/dev/null
         openssl req -newkey rsa:2048 -nodes -subj "/CN=$host" -keyout "$certs/portal.key" -out "$certs/portal.csr" 2>/dev/null
@@ -41,8 +41,9 @@ start)
     fi
     # cert-sync --user replaces the user store with the list it is given, so it runs only while
     # Mono does not trust the CA yet.
+    fp() { openssl x509 -fingerprint -noout -in "$1" 2>/dev/null; }
     trust="${XDG_CONFIG_HOME:-$HOME/.config}/.mono/new-certs/Trust/$(openssl x509 -hash -noout -in "$certs/ca.crt").0"
-    [ -f "$trust" ] || cert-sync --user "$certs/ca.crt" >&2
+    [ "$(fp "$trust")" = "$(fp "$certs/ca.crt")" ] || cert-sync --user "$certs/ca.crt" >&2
     rm -f "$store/portal.log"
     nohup dotnet "$dll" "${PORTAL_PORT:-0}" "$certs" "$store" "$here" > "$store/portal.log" 2>&1 < /dev/null &
     echo $! > "$pidfile"
