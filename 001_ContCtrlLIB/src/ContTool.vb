@@ -42,9 +42,11 @@ Public Module ContTool
         Array.Copy(sjis.GetBytes(str), Start - 1, bs, 0, Length)
         Dim Sstr As String = sjis.GetString(bs)
 
-        If Asc(Microsoft.VisualBasic.Right(Sstr, 1)) = 0 Then
-            Return Sstr.Substring(0, Sstr.Length - 1)
-        End If
+        ' A cut through a double-byte character leaves its lead byte, decoded as a stray "・" (on Mono
+        ' followed by a NUL): both are dropped.
+        Do While Sstr <> "" AndAlso (Asc(Microsoft.VisualBasic.Right(Sstr, 1)) = 0 OrElse sjis.GetByteCount(Sstr) > Length)
+            Sstr = Sstr.Substring(0, Sstr.Length - 1)
+        Loop
         Return Sstr
     End Function
 

@@ -194,7 +194,7 @@ L0:
     '''  -2:行数が0以下なので何もしません
     '''  -3:メモリー確保でエラー発生(OutOfMemory)
     '''</remarks>
-    Public Function MGet(ByVal SRow As Integer, ByVal SCol As Integer, ByVal SAtai As String) As Integer
+    Public Function MGet(ByVal SRow As Integer, ByVal SCol As Integer, ByRef SAtai As String) As Integer
         If SCol > Int_MEMCOL Then
             Return -1
         End If
