@@ -342,6 +342,45 @@ Public Class RecordingTests
         Assert.False(File.Exists(P("a.avi")))
     End Sub
 
+    ''' <summary>
+    ''' PptCapture's results: -1 with its message when PowerPoint can't open the file, 2 when the
+    ''' window selector is cancelled (PowerPoint closed), 1 when the show window is closed while
+    ''' recording (PowerPoint lost), 4 at the trial's 2-minute limit.
+    ''' </summary>
+    <Fact>
+    Public Sub PptCaptureResultCodes()
+        OpenMain()
+        Dim start As Action(Of Form) = Sub(f) Ctl(Of Button)(f, "CBtn_Slide_Capt_Start").PerformClick()
+        File.WriteAllText(P("bad.pptx"), "not a presentation")
+        SetPaths(P("bad.pptx"), P("bad.avi"))
+        ans.Handle(start).Click("OK")
+        Click("CBtn_Slide_Capt_Start")
+        Assert.StartsWith("録画中にエラーが発生しました。", ans.Messages.Last())
+        Assert.Contains("PowerPointファイルがオープンできませんでした。", ans.Messages.Last())
+
+        SetPaths(MakePptx("talk.pptx", 2), P("talk.avi"))
+        ans.Handle(start).Handle(Sub(f) Ctl(Of Button)(f, "CBtn_No").PerformClick())
+        Assert.Equal(2, main.PptCapture())
+        Assert.Null(Show())
+
+        ans.Handle(start).Handle(Sub(f) Ctl(Of Button)(f, "CBtn_Yes").PerformClick())
+        during.When(Function() Open(Of VelleTix_Main.PharDispSlideCtrl)() IsNot Nothing,
+                    Sub() Show().Close(), 1.5)
+        Assert.Equal(1, main.PptCapture())
+        Assert.True(Recorded("talk"))
+
+        Txt("CTxt_File_Output").Text = P("limit.avi")
+        ans.Handle(Sub(f)
+                       Ctl(Of RadioButton)(f, "Radio_ScreenMode_1").Checked = True
+                       start(f)
+                   End Sub).Click("OK")
+        Dim watch = Stopwatch.StartNew()
+        Assert.Equal(4, main.PptCapture())
+        Assert.InRange(watch.Elapsed.TotalSeconds, 121, 180)
+        Assert.True(Recorded("limit"))
+        Assert.Null(Show())
+    End Sub
+
     ''' <summary>A merge that fails (the WAV holds no sound) puts the original AVI back.</summary>
     <Fact>
     Public Sub MergeFailureRestoresTheAvi()
