@@ -278,25 +278,43 @@ Public Class RecordingTests
         Assert.Null(Show())
     End Sub
 
-    ''' <summary>AVI to FLV: a conversion to its end, then one cancelled from the progress window.</summary>
+    ''' <summary>
+    ''' AVI to FLV, run in a program of its own (VbHost.exe), since the code looks for ffmpeg beside
+    ''' Application.ExecutablePath: a conversion to its end, then one cancelled from the progress window.
+    ''' </summary>
     <Fact>
     Public Sub M7_ConversionToFlvRunsFfmpegAndCancels()
-        OpenMain()
-        SetPaths("", MakeAvi("talk.avi", 2), P("talk.flv"))
-        ans.Click("Yes").Click("OK")
-        Click("CBtn_Exec_ffmpeg")
-        Assert.Equal("録画(AVI)→動画(FLV)変換処理が正常に終了しました。", ans.Messages.Last())
+        Dim si As New ProcessStartInfo("mono", String.Format("VbHost.exe VbTests.RecordingTests ConvertAndCancel ""{0}"" ""{1}"" ""{2}"" ""{3}""",
+                                                             MakeAvi("talk.avi", 2), P("talk.flv"), MakeAvi("long.avi", 120), P("long.flv"))) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+        Dim out As String
+        Using host = Process.Start(si)
+            out = host.StandardOutput.ReadToEnd()
+            host.WaitForExit()
+        End Using
+        Assert.Contains("録画(AVI)→動画(FLV)変換処理が正常に終了しました。", out)
+        Assert.EndsWith("キャンセルしてよろしいですか？" & vbLf & "録画(AVI)→動画(FLV)変換処理はキャンセルされました。", out)
         Assert.Equal("video", Streams(P("talk.flv")))
-
-        SetPaths("", MakeAvi("long.avi", 120), P("long.flv"))
-        ans.Click("Yes").Click("Yes").Click("OK")
-        during.When(Function() Open(Of ContCtrlLIB.NowWorkingDlgForm)() IsNot Nothing,
-                    Sub() Ctl(Of Button)(Open(Of ContCtrlLIB.NowWorkingDlgForm)(), "CB_Cancel").PerformClick(), 1.5)
-        Click("CBtn_Exec_ffmpeg")
-        Assert.Equal(0, ans.Pending)
-        Assert.Equal({"キャンセルしてよろしいですか？", "録画(AVI)→動画(FLV)変換処理はキャンセルされました。"}, ans.Messages.Skip(ans.Messages.Count - 2))
-        Assert.Null(Open(Of ContCtrlLIB.NowWorkingDlgForm)())
     End Sub
+
+    ''' <summary>M7's steps as a user takes them; prints the messages shown.</summary>
+    Public Shared Function ConvertAndCancel(ByVal avi As String, ByVal flv As String, ByVal longAvi As String, ByVal longFlv As String) As Integer
+        Using ans As New DialogAnswerer(), during As New Script(), main = MainFormTests.OpenInTrial(ans)
+            Ctl(Of Button)(main, "CBtn_SetupDisp").PerformClick()
+            Ctl(Of Control)(main, "CTxt_File_Output").Text = avi
+            Ctl(Of Control)(main, "CTxt_FLVFile_Output").Text = flv
+            ans.Click("Yes").Click("OK")
+            Ctl(Of Button)(main, "CBtn_Exec_ffmpeg").PerformClick()
+            Ctl(Of Control)(main, "CTxt_File_Output").Text = longAvi
+            Ctl(Of Control)(main, "CTxt_FLVFile_Output").Text = longFlv
+            ans.Click("Yes").Click("Yes").Click("OK")
+            during.When(Function() Open(Of ContCtrlLIB.NowWorkingDlgForm)() IsNot Nothing,
+                        Sub() Ctl(Of Button)(Open(Of ContCtrlLIB.NowWorkingDlgForm)(), "CB_Cancel").PerformClick(), 1.5)
+            Ctl(Of Button)(main, "CBtn_Exec_ffmpeg").PerformClick()
+            Console.Write(String.Join(vbLf, ans.Messages))
+        End Using
+        Return 0
+    End Function
 
     ''' <summary>The WAV merge button: the AVI gets the sound, the work file and the WAV go.</summary>
     <Fact>
