@@ -329,6 +329,35 @@ Public Class RecordingTests
         Assert.False(File.Exists(P("talk.wav")) OrElse File.Exists(P("PSAviWork_talk.avi")))
     End Sub
 
+    ''' <summary>Play: the AVI opens in the player set up as start.sh does (xdg-open, ffplay).</summary>
+    <Fact(Skip:="Mono 6.8's Process.Start(file) never runs xdg-open (Win32Exception: Access denied); see the ppt branch report")>
+    Public Sub M9_PlayOpensTheAviInThePlayer()
+        OpenMain()
+        Dim avi = MakeAvi("talk.avi", 2), apps = P("share/applications")
+        Directory.CreateDirectory(apps)
+        File.WriteAllText(Path.Combine(apps, "ffplay.desktop"), "[Desktop Entry]" & vbLf & "Type=Application" & vbLf & "Name=ffplay" & vbLf &
+                          "Exec=ffplay %f" & vbLf & "MimeType=video/x-msvideo;" & vbLf)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", P("share"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", P("config"))
+        Try
+            Run("xdg-mime", "default ffplay.desktop video/x-msvideo")
+            SetPaths("", avi)
+            ans.Click("OK")
+            Click("CBtn_Avi_Play")
+            Assert.Equal("", If(ans.Pending = 0, ans.Messages.Last(), ""))   ' no failure message
+            Dim player As Integer = 0
+            WaitFor(Function()
+                        player = Directory.GetDirectories("/proc").Select(Function(d) Path.GetFileName(d)).Where(Function(d) d.All(AddressOf Char.IsDigit)) _
+                                 .FirstOrDefault(Function(d) File.Exists("/proc/" & d & "/cmdline") AndAlso File.ReadAllText("/proc/" & d & "/cmdline").Contains("ffplay" & vbNullChar & avi))
+                        Return player <> 0
+                    End Function, 20)
+            Process.GetProcessById(player).Kill()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+        End Try
+    End Sub
+
     ' ---- the branches the jobs rest on ----
 
     ''' <summary>
