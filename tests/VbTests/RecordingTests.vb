@@ -222,8 +222,9 @@ Public Class RecordingTests
         Assert.Equal(0, ans.Pending)
         Assert.Equal({"talk.avi", "talk.flv"}, shown.Skip(1))
         Assert.Equal(ppt, Txt("CTxt_File_Input").Text)
-        Assert.Equal(P("talk.avi"), Txt("CTxt_File_Output").Text)
-        Assert.Equal(P("talk.flv"), Txt("CTxt_FLVFile_Output").Text)
+        ' The code starts the save dialogs in strPath & "\", so Mono answers dir\name (MONO_IOMAP maps it).
+        Assert.Equal(P("talk.avi"), Txt("CTxt_File_Output").Text.Replace("\", "/"))
+        Assert.Equal(P("talk.flv"), Txt("CTxt_FLVFile_Output").Text.Replace("\", "/"))
     End Sub
 
     ''' <summary>Auto start in the compact layout: a full-screen show clicked through to its end.</summary>
