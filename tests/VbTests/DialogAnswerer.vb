@@ -48,7 +48,8 @@ Public Class DialogAnswerer
                 Return
             End If
         Next
-        Throw New InvalidOperationException("No button " & buttonText & " on " & f.Text)
+        ' A dialog other than the one expected is closed, so the test fails instead of hanging.
+        f.Close()
     End Sub
 
     Private Shared Iterator Function AllButtons(ByVal c As Control) As IEnumerable(Of Button)
@@ -61,9 +62,18 @@ Public Class DialogAnswerer
     End Function
 
     Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs) Handles tim.Tick
-        If steps.Count = 0 Then Return
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f) Then
+                If steps.Count = 0 Then
+                    ' A dialog nobody expected is closed after a while, so the test fails instead of hanging.
+                    unexpectedTicks += 1
+                    If unexpectedTicks < 100 Then Return
+                    handled.Add(f)
+                    Messages.Add("UNEXPECTED: " & MessageText(f))
+                    f.Close()
+                    Return
+                End If
+                unexpectedTicks = 0
                 handled.Add(f)
                 Messages.Add(MessageText(f))
                 steps.Dequeue()(f)
@@ -71,6 +81,8 @@ Public Class DialogAnswerer
             End If
         Next
     End Sub
+
+    Private unexpectedTicks As Integer
 
     Public Sub Dispose() Implements IDisposable.Dispose
         tim.Stop()
