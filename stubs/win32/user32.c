@@ -330,8 +330,26 @@ int32_t GetDC(intptr_t hwnd)
     return (int32_t)(intptr_t)dc;
 }
 
-/* With no window (the desktop): every window over the rectangle repaints, as Windows does, by
- * covering it with a transparent window for a moment. */
+/* Clears (rx,ry,cx,cy) in root coordinates on w and every window below it, each sending itself
+ * an Expose so its owner repaints. */
+static void expose_tree(Window w, int wx, int wy, int rx, int ry, int cx, int cy)
+{
+    XWindowAttributes a;
+    Window r, p, *kids = NULL;
+    unsigned int n, i;
+    if (!XGetWindowAttributes(dpy, w, &a) || a.map_state != IsViewable || a.class != InputOutput) return;
+    if (rx + cx <= wx || ry + cy <= wy || rx >= wx + a.width || ry >= wy + a.height) return;
+    XClearArea(dpy, w, rx - wx, ry - wy, cx, cy, True);
+    if (!XQueryTree(dpy, w, &r, &p, &kids, &n)) return;
+    for (i = 0; i < n; i++) {
+        XWindowAttributes k;
+        if (XGetWindowAttributes(dpy, kids[i], &k))
+            expose_tree(kids[i], wx + k.x + k.border_width, wy + k.y + k.border_width, rx, ry, cx, cy);
+    }
+    if (kids) XFree(kids);
+}
+
+/* With no window (the desktop), every window over the rectangle repaints it, as on Windows. */
 int32_t InvalidateRect(intptr_t hwnd, const RECT *rc, int32_t erase)
 {
     int x = 0, y = 0, cx, cy;
@@ -341,13 +359,9 @@ int32_t InvalidateRect(intptr_t hwnd, const RECT *rc, int32_t erase)
     if (rc) { x = rc->left; y = rc->top; cx = rc->right - rc->left; cy = rc->bottom - rc->top; }
     if (cx > 0 && cy > 0) {
         if (!hwnd) {
-            XSetWindowAttributes sa;
-            sa.override_redirect = True;
-            sa.background_pixmap = None;
-            Window cover = XCreateWindow(dpy, root, x, y, cx, cy, 0, CopyFromParent, InputOutput,
-                                         CopyFromParent, CWOverrideRedirect | CWBackPixmap, &sa);
-            XMapRaised(dpy, cover);
-            XDestroyWindow(dpy, cover);
+            /* 2 pixels more each side: the selector's 2-pixel pen straddles the rectangle's edge,
+             * and what it draws outside would stay on the screen */
+            expose_tree(root, 0, 0, x - 2, y - 2, cx + 4, cy + 4);
         } else {
             XClearArea(dpy, (Window)hwnd, x, y, cx, cy, True);
         }
