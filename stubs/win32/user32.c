@@ -10,6 +10,7 @@
 #include <X11/extensions/XTest.h>
 #include <X11/extensions/XInput2.h>
 #include <dlfcn.h>
+#include <pthread.h>
 #include <malloc.h>
 #include <stdint.h>
 #include <string.h>
@@ -24,6 +25,7 @@ static int xi_opcode = -1;
 static int pressed_since[8];      /* button pressed since the last GetAsyncKeyState call */
 static int x_failed;
 static XErrorHandler prev_handler;
+static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;   /* PSCapt may call from its own thread */
 
 static int on_error(Display *d, XErrorEvent *e)
 {
@@ -35,9 +37,10 @@ static int on_error(Display *d, XErrorEvent *e)
  * (a stale window id) turned into a failed call instead of an exit. */
 static int enter(void)
 {
+    pthread_mutex_lock(&lock);
     if (!dpy) {
         dpy = XOpenDisplay(NULL);
-        if (!dpy) return 0;
+        if (!dpy) { pthread_mutex_unlock(&lock); return 0; }
         XSynchronize(dpy, True);
         root = DefaultRootWindow(dpy);
         int ev, err;
@@ -57,6 +60,7 @@ static void leave(void)
 {
     XSync(dpy, False);
     XSetErrorHandler(prev_handler);
+    pthread_mutex_unlock(&lock);
 }
 
 static Window parent_of(Window w)
