@@ -2,7 +2,8 @@
  * and PharDispWindowSel (window picking, rectangles, title, move/resize, screen DC) call, plus those
  * PSCapt uses. Mono's Control.Handle is an X window id, so HWNDs are X window ids; a WinForms form's
  * Handle is its client window, whose parent is the top-level window holding the title.
- * Sizes follow the Declares: HWND As Integer/IntPtr, BOOL 32-bit, "As Long" returns 64-bit. */
+ * Sizes follow the Declares: HWND arguments read as 32 bits (Integer or IntPtr), HWND/HDC and
+ * "As Long" results pointer-sized, BOOL 32-bit. */
 #include <X11/Xlib.h>
 #include <X11/Xatom.h>
 #include <X11/Xutil.h>
@@ -123,15 +124,15 @@ static int outer_rect(Window w, int *x, int *y, int *cx, int *cy)
     return !x_failed;
 }
 
-int32_t GetDesktopWindow(void)
+intptr_t GetDesktopWindow(void)
 {
     if (!enter()) return 0;
     leave();
-    return (int32_t)root;
+    return (intptr_t)(uint32_t)root;
 }
 
 /* The top-level window under a screen point (the one holding the title), 0 if only the desktop. */
-int32_t WindowFromPoint(int32_t px, int32_t py)
+intptr_t WindowFromPoint(int32_t px, int32_t py)
 {
     Window r, p, *kids = NULL, hit = 0;
     unsigned int n;
@@ -150,7 +151,7 @@ int32_t WindowFromPoint(int32_t px, int32_t py)
         if (kids) XFree(kids);
     }
     leave();
-    return x_failed ? 0 : (int32_t)hit;
+    return x_failed ? 0 : (intptr_t)(uint32_t)hit;
 }
 
 int64_t GetWindowRect(int32_t hwnd, RECT *rc)
@@ -273,7 +274,7 @@ int64_t GetAsyncKeyState(int32_t vkey)
 }
 
 /* Raises the top-level window and gives it the keyboard; returns the previous focus window. */
-int32_t SetActiveWindow(int32_t hwnd)
+intptr_t SetActiveWindow(int32_t hwnd)
 {
     Window w = (Window)(uint32_t)hwnd, prev = 0, top, c;
     int revert;
@@ -285,7 +286,7 @@ int32_t SetActiveWindow(int32_t hwnd)
     XSetInputFocus(dpy, c ? c : top, RevertToParent, CurrentTime);
     leave();
     if (x_failed) return 0;
-    return prev > PointerRoot ? (int32_t)prev : 0;
+    return prev > PointerRoot ? (intptr_t)(uint32_t)prev : 0;
 }
 
 /* VK_TAB and VK_SHIFT (the keys the controls send) through XTest; flag 2 is KEYEVENTF_KEYUP. */
@@ -308,30 +309,32 @@ void keybd_event(uint8_t vk, uint8_t scan, int32_t flags, int32_t extra)
 /* A device context for System.Drawing's Graphics.FromHdc, which (libgdiplus's GdipCreateFromHDC)
  * takes it as a GDI+ graphics of an X drawable: one made by GdipCreateFromXDrawable_linux for
  * the window, copied below 2 GB because the Declare returns the DC As Integer. */
-int32_t GetDC(intptr_t hwnd)
+intptr_t GetDC(intptr_t hwnd)
 {
     static void *dc;
     static Window dc_win;
     typedef int (*create_fn)(Drawable, Display *, void **);
     Window w;
-    void *lib, *g = NULL;
+    void *lib, *g = NULL, *low;
     create_fn create;
-    size_t size;
     if (!enter()) return 0;
     w = hwnd ? (Window)hwnd : root;
+    if (!dc || dc_win != w) {
+        lib = dlopen("libgdiplus.so.0", RTLD_NOW | RTLD_GLOBAL);
+        if (!lib) lib = dlopen("libgdiplus.so", RTLD_NOW | RTLD_GLOBAL);
+        create = lib ? (create_fn)dlsym(lib, "GdipCreateFromXDrawable_linux") : NULL;
+        if (create && create(w, dpy, &g) == 0 && g) {
+            size_t size = malloc_usable_size(g);
+            low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+            if (low != MAP_FAILED) {
+                memcpy(low, g, size);
+                dc = low;
+                dc_win = w;
+            }
+        }
+    }
     leave();
-    if (dc && dc_win == w) return (int32_t)(intptr_t)dc;
-    lib = dlopen("libgdiplus.so.0", RTLD_NOW | RTLD_GLOBAL);
-    if (!lib) lib = dlopen("libgdiplus.so", RTLD_NOW | RTLD_GLOBAL);
-    create = lib ? (create_fn)dlsym(lib, "GdipCreateFromXDrawable_linux") : NULL;
-    if (!create || create(w, dpy, &g) != 0 || !g) return 0;
-    size = malloc_usable_size(g);
-    void *low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
-    if (low == MAP_FAILED) return 0;
-    memcpy(low, g, size);
-    dc = low;
-    dc_win = w;
-    return (int32_t)(intptr_t)dc;
+    return dc && dc_win == w ? (intptr_t)dc : 0;
 }
 
 /* Clears (rx,ry,cx,cy) in root coordinates on w and every window below it, each sending itself
