@@ -44,13 +44,6 @@ static int enter(void)
         if (!dpy) { pthread_mutex_unlock(&lock); return 0; }
         XSynchronize(dpy, True);
         root = DefaultRootWindow(dpy);
-        int ev, err;
-        if (XQueryExtension(dpy, "XInputExtension", &xi_opcode, &ev, &err)) {
-            unsigned char bits[XIMaskLen(XI_LASTEVENT)] = {0};
-            XIEventMask m = { XIAllMasterDevices, sizeof bits, bits };
-            XISetMask(bits, XI_RawButtonPress);
-            XISelectEvents(dpy, root, &m, 1);
-        } else xi_opcode = -1;
     }
     x_failed = 0;
     prev_handler = XSetErrorHandler(on_error);
@@ -253,6 +246,15 @@ int64_t GetAsyncKeyState(int32_t vkey)
     int64_t state = 0;
     if (vkey < 1 || vkey > 4 || !button_of[vkey]) return 0;
     if (!enter()) return 0;
+    if (xi_opcode == -1) {      /* from the first call on, button presses are counted */
+        int ev, err;
+        if (XQueryExtension(dpy, "XInputExtension", &xi_opcode, &ev, &err)) {
+            unsigned char bits[XIMaskLen(XI_LASTEVENT)] = {0};
+            XIEventMask m = { XIAllMasterDevices, sizeof bits, bits };
+            XISetMask(bits, XI_RawButtonPress);
+            XISelectEvents(dpy, root, &m, 1);
+        } else xi_opcode = -2;
+    }
     while (XPending(dpy)) {
         XEvent ev;
         XNextEvent(dpy, &ev);
