@@ -2,7 +2,8 @@
  * and PharDispWindowSel (window picking, rectangles, title, move/resize, screen DC) call, plus those
  * PSCapt uses. Mono's Control.Handle is an X window id, so HWNDs are X window ids; a WinForms form's
  * Handle is its client window, whose parent is the top-level window holding the title.
- * Sizes follow the Declares: HWND As Integer/IntPtr, BOOL 32-bit, "As Long" returns 64-bit. */
+ * Sizes follow the Declares: HWND arguments read as 32 bits (Integer or IntPtr), HWND/HDC and
+ * "As Long" results pointer-sized, BOOL 32-bit. */
 #include <X11/Xlib.h>
 #include <X11/Xatom.h>
 #include <X11/Xutil.h>
@@ -10,6 +11,7 @@
 #include <X11/extensions/XTest.h>
 #include <X11/extensions/XInput2.h>
 #include <dlfcn.h>
+#include <pthread.h>
 #include <malloc.h>
 #include <stdint.h>
 #include <string.h>
@@ -24,6 +26,7 @@ static int xi_opcode = -1;
 static int pressed_since[8];      /* button pressed since the last GetAsyncKeyState call */
 static int x_failed;
 static XErrorHandler prev_handler;
+static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;   /* PSCapt may call from its own thread */
 
 static int on_error(Display *d, XErrorEvent *e)
 {
@@ -35,18 +38,12 @@ static int on_error(Display *d, XErrorEvent *e)
  * (a stale window id) turned into a failed call instead of an exit. */
 static int enter(void)
 {
+    pthread_mutex_lock(&lock);
     if (!dpy) {
         dpy = XOpenDisplay(NULL);
-        if (!dpy) return 0;
+        if (!dpy) { pthread_mutex_unlock(&lock); return 0; }
         XSynchronize(dpy, True);
         root = DefaultRootWindow(dpy);
-        int ev, err;
-        if (XQueryExtension(dpy, "XInputExtension", &xi_opcode, &ev, &err)) {
-            unsigned char bits[XIMaskLen(XI_LASTEVENT)] = {0};
-            XIEventMask m = { XIAllMasterDevices, sizeof bits, bits };
-            XISetMask(bits, XI_RawButtonPress);
-            XISelectEvents(dpy, root, &m, 1);
-        } else xi_opcode = -1;
     }
     x_failed = 0;
     prev_handler = XSetErrorHandler(on_error);
@@ -57,6 +54,7 @@ static void leave(void)
 {
     XSync(dpy, False);
     XSetErrorHandler(prev_handler);
+    pthread_mutex_unlock(&lock);
 }
 
 static Window parent_of(Window w)
@@ -119,15 +117,15 @@ static int outer_rect(Window w, int *x, int *y, int *cx, int *cy)
     return !x_failed;
 }
 
-int32_t GetDesktopWindow(void)
+intptr_t GetDesktopWindow(void)
 {
     if (!enter()) return 0;
     leave();
-    return (int32_t)root;
+    return (intptr_t)(uint32_t)root;
 }
 
 /* The top-level window under a screen point (the one holding the title), 0 if only the desktop. */
-int32_t WindowFromPoint(int32_t px, int32_t py)
+intptr_t WindowFromPoint(int32_t px, int32_t py)
 {
     Window r, p, *kids = NULL, hit = 0;
     unsigned int n;
@@ -146,7 +144,7 @@ int32_t WindowFromPoint(int32_t px, int32_t py)
         if (kids) XFree(kids);
     }
     leave();
-    return x_failed ? 0 : (int32_t)hit;
+    return x_failed ? 0 : (intptr_t)(uint32_t)hit;
 }
 
 int64_t GetWindowRect(int32_t hwnd, RECT *rc)
@@ -248,6 +246,15 @@ int64_t GetAsyncKeyState(int32_t vkey)
     int64_t state = 0;
     if (vkey < 1 || vkey > 4 || !button_of[vkey]) return 0;
     if (!enter()) return 0;
+    if (xi_opcode == -1) {      /* from the first call on, button presses are counted */
+        int ev, err;
+        if (XQueryExtension(dpy, "XInputExtension", &xi_opcode, &ev, &err)) {
+            unsigned char bits[XIMaskLen(XI_LASTEVENT)] = {0};
+            XIEventMask m = { XIAllMasterDevices, sizeof bits, bits };
+            XISetMask(bits, XI_RawButtonPress);
+            XISelectEvents(dpy, root, &m, 1);
+        } else xi_opcode = -2;
+    }
     while (XPending(dpy)) {
         XEvent ev;
         XNextEvent(dpy, &ev);
@@ -269,7 +276,7 @@ int64_t GetAsyncKeyState(int32_t vkey)
 }
 
 /* Raises the top-level window and gives it the keyboard; returns the previous focus window. */
-int32_t SetActiveWindow(int32_t hwnd)
+intptr_t SetActiveWindow(int32_t hwnd)
 {
     Window w = (Window)(uint32_t)hwnd, prev = 0, top, c;
     int revert;
@@ -281,7 +288,7 @@ int32_t SetActiveWindow(int32_t hwnd)
     XSetInputFocus(dpy, c ? c : top, RevertToParent, CurrentTime);
     leave();
     if (x_failed) return 0;
-    return prev > PointerRoot ? (int32_t)prev : 0;
+    return prev > PointerRoot ? (intptr_t)(uint32_t)prev : 0;
 }
 
 /* VK_TAB and VK_SHIFT (the keys the controls send) through XTest; flag 2 is KEYEVENTF_KEYUP. */
@@ -304,34 +311,54 @@ void keybd_event(uint8_t vk, uint8_t scan, int32_t flags, int32_t extra)
 /* A device context for System.Drawing's Graphics.FromHdc, which (libgdiplus's GdipCreateFromHDC)
  * takes it as a GDI+ graphics of an X drawable: one made by GdipCreateFromXDrawable_linux for
  * the window, copied below 2 GB because the Declare returns the DC As Integer. */
-int32_t GetDC(intptr_t hwnd)
+intptr_t GetDC(intptr_t hwnd)
 {
     static void *dc;
     static Window dc_win;
     typedef int (*create_fn)(Drawable, Display *, void **);
     Window w;
-    void *lib, *g = NULL;
+    void *lib, *g = NULL, *low;
     create_fn create;
-    size_t size;
     if (!enter()) return 0;
     w = hwnd ? (Window)hwnd : root;
+    if (!dc || dc_win != w) {
+        lib = dlopen("libgdiplus.so.0", RTLD_NOW | RTLD_GLOBAL);
+        if (!lib) lib = dlopen("libgdiplus.so", RTLD_NOW | RTLD_GLOBAL);
+        create = lib ? (create_fn)dlsym(lib, "GdipCreateFromXDrawable_linux") : NULL;
+        if (create && create(w, dpy, &g) == 0 && g) {
+            size_t size = malloc_usable_size(g);
+            low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+            if (low != MAP_FAILED) {
+                memcpy(low, g, size);
+                dc = low;
+                dc_win = w;
+            }
+        }
+    }
     leave();
-    if (dc && dc_win == w) return (int32_t)(intptr_t)dc;
-    lib = dlopen("libgdiplus.so.0", RTLD_NOW | RTLD_GLOBAL);
-    if (!lib) lib = dlopen("libgdiplus.so", RTLD_NOW | RTLD_GLOBAL);
-    create = lib ? (create_fn)dlsym(lib, "GdipCreateFromXDrawable_linux") : NULL;
-    if (!create || create(w, dpy, &g) != 0 || !g) return 0;
-    size = malloc_usable_size(g);
-    void *low = mmap(NULL, size, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
-    if (low == MAP_FAILED) return 0;
-    memcpy(low, g, size);
-    dc = low;
-    dc_win = w;
-    return (int32_t)(intptr_t)dc;
+    return dc && dc_win == w ? (intptr_t)dc : 0;
 }
 
-/* With no window (the desktop): every window over the rectangle repaints, as Windows does, by
- * covering it with a transparent window for a moment. */
+/* Clears (rx,ry,cx,cy) in root coordinates on w and every window below it, each sending itself
+ * an Expose so its owner repaints. */
+static void expose_tree(Window w, int wx, int wy, int rx, int ry, int cx, int cy)
+{
+    XWindowAttributes a;
+    Window r, p, *kids = NULL;
+    unsigned int n, i;
+    if (!XGetWindowAttributes(dpy, w, &a) || a.map_state != IsViewable || a.class != InputOutput) return;
+    if (rx + cx <= wx || ry + cy <= wy || rx >= wx + a.width || ry >= wy + a.height) return;
+    XClearArea(dpy, w, rx - wx, ry - wy, cx, cy, True);
+    if (!XQueryTree(dpy, w, &r, &p, &kids, &n)) return;
+    for (i = 0; i < n; i++) {
+        XWindowAttributes k;
+        if (XGetWindowAttributes(dpy, kids[i], &k))
+            expose_tree(kids[i], wx + k.x + k.border_width, wy + k.y + k.border_width, rx, ry, cx, cy);
+    }
+    if (kids) XFree(kids);
+}
+
+/* With no window (the desktop), every window over the rectangle repaints it, as on Windows. */
 int32_t InvalidateRect(intptr_t hwnd, const RECT *rc, int32_t erase)
 {
     int x = 0, y = 0, cx, cy;
@@ -341,13 +368,9 @@ int32_t InvalidateRect(intptr_t hwnd, const RECT *rc, int32_t erase)
     if (rc) { x = rc->left; y = rc->top; cx = rc->right - rc->left; cy = rc->bottom - rc->top; }
     if (cx > 0 && cy > 0) {
         if (!hwnd) {
-            XSetWindowAttributes sa;
-            sa.override_redirect = True;
-            sa.background_pixmap = None;
-            Window cover = XCreateWindow(dpy, root, x, y, cx, cy, 0, CopyFromParent, InputOutput,
-                                         CopyFromParent, CWOverrideRedirect | CWBackPixmap, &sa);
-            XMapRaised(dpy, cover);
-            XDestroyWindow(dpy, cover);
+            /* 2 pixels more each side: the selector's 2-pixel pen straddles the rectangle's edge,
+             * and what it draws outside would stay on the screen */
+            expose_tree(root, 0, 0, x - 2, y - 2, cx + 4, cy + 4);
         } else {
             XClearArea(dpy, (Window)hwnd, x, y, cx, cy, True);
         }
