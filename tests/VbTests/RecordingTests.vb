@@ -138,6 +138,13 @@ Public Class RecordingTests
         Process.Start("xdotool", String.Format("mousemove {0} {1} click 1", r.X + r.Width \ 2, r.Y + r.Height \ 2)).WaitForExit()
     End Sub
 
+    ''' <summary>Seconds recorded, as the SlideCtrl bar shows them (-1 while it is not up).</summary>
+    Private Shared Function Recording() As Integer
+        Dim bar = Open(Of VelleTix_Main.PharDispSlideCtrl)()
+        Dim t = If(bar Is Nothing, "", Ctl(Of Label)(bar, "Lbl_CaptTime").Text)
+        Return If(t.StartsWith("録画時間 00:00:"), CInt(Val(t.Substring(11, 2))), -1)
+    End Function
+
     Private Function Recorded(ByVal body As String) As Boolean
         Return File.Exists(P(body & ".avi")) AndAlso New FileInfo(P(body & ".avi")).Length > 0 AndAlso
                File.Exists(P(body & ".jpg")) AndAlso Not File.Exists(P(body & ".wav"))
@@ -265,7 +272,7 @@ Public Class RecordingTests
                    End Sub).Click("No")
         Dim bar = Function() Open(Of VelleTix_Main.PharDispSlideCtrl)()
         Dim press = Sub(b As String) Ctl(Of Button)(bar(), b).PerformClick()
-        during.When(Function() bar() IsNot Nothing, Sub() press("CBtn_Slide_Next"), 1) _
+        during.When(Function() Recording() >= 1, Sub() press("CBtn_Slide_Next")) _
               .When(Function() True, Sub() press("CBtn_Pause"), 1) _
               .When(Function() True, Sub() slides.Add(Ctl(Of Button)(bar(), "CBtn_Pause").Text), 1) _
               .When(Function() True, Sub() press("CBtn_Pause"), 0.5) _
@@ -412,8 +419,7 @@ Public Class RecordingTests
         Assert.Null(Show())
 
         ans.Handle(start).Handle(Sub(f) Ctl(Of Button)(f, "CBtn_Yes").PerformClick())
-        during.When(Function() Open(Of VelleTix_Main.PharDispSlideCtrl)() IsNot Nothing,
-                    Sub() Show().Close(), 1.5)
+        during.When(Function() Recording() >= 2, Sub() Show().Close())
         Assert.Equal(1, main.PptCapture())
         Assert.True(Recorded("talk"))
 
