@@ -21,13 +21,17 @@ Public Class PortalServer
 
     Public Sub New()
         Start()
-        If Not Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") Then
-            wm = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
-            Dim till As Date = Now.AddSeconds(10)
-            Do Until Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") OrElse Now > till
-                Threading.Thread.Sleep(100)
-            Loop
-        End If
+    End Sub
+
+    ''' <summary>Starts openbox unless the display has a window manager.</summary>
+    Public Sub EnsureWindowManager()
+        If Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") Then Return
+        If wm IsNot Nothing AndAlso Not wm.HasExited Then wm.Kill()
+        wm = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
+        Dim till As Date = Now.AddSeconds(10)
+        Do Until Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") OrElse Now > till
+            Threading.Thread.Sleep(100)
+        Loop
     End Sub
 
     Public Sub Start()
@@ -71,7 +75,7 @@ Public Class PortalServer
 
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()
-        If wm IsNot Nothing Then wm.Kill() : wm.WaitForExit()
+        If wm IsNot Nothing AndAlso Not wm.HasExited Then wm.Kill()
         SetProxy(oldProxy)
         Directory.Delete(Store, True)
     End Sub
