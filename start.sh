@@ -5,11 +5,20 @@ here=$(cd "$(dirname "$0")" && pwd)
 bin="$here/002_VelleTixMain/src/bin/Debug/net48"
 [ -f "$bin/VelleTixMain.exe" ] || { echo "Build first (see README)"; exit 1; }
 
+# The portal stand-in, reached through the proxy setting.
+eval "$(bash "$here/stubs/portal/portal.sh" start)"
+trap 'bash "$here/stubs/portal/portal.sh" stop' EXIT
+
 # Player: .avi files open through xdg-open in ffplay.
 apps="${XDG_DATA_HOME:-$HOME/.local/share}/applications"
 mkdir -p "$apps"
 printf '[Desktop Entry]\nType=Application\nName=ffplay\nExec=ffplay -autoexit %%f\nMimeType=video/x-msvideo;\nNoDisplay=true\n' > "$apps/ffplay.desktop"
 xdg-mime default ffplay.desktop video/x-msvideo
 
+# Forms are activated only under a window manager: a bare display (Xvfb) gets openbox.
+if ! xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id"; then
+    openbox & sleep 1
+fi
+
 cd "$bin"
-MONO_IOMAP=all exec mono VelleTixMain.exe
+LANG=ja_JP.UTF-8 MONO_IOMAP=all mono VelleTixMain.exe
