@@ -1831,8 +1831,9 @@ aviToFlvConvertMes2:
 
         Try
             ' The file is opened with its associated player; a failure shows a message and returns
-            ' False.
-            System.Diagnostics.Process.Start(FileName)
+            ' False. Mono's Process.Start(file) does not hand a file to the desktop's opener, so
+            ' xdg-open is called for it, with the path in "/" form.
+            System.Diagnostics.Process.Start("xdg-open", Chr(34) & FileName.Replace("\", "/") & Chr(34))
         Catch
             C_MSGBOX("録画(AVI)ファイルの再生に失敗しました。" & vbCrLf & Err.Description, "E", 0, MsgBoxStyle.OkOnly)
             Return False

@@ -338,7 +338,7 @@ Public Class RecordingTests
     End Sub
 
     ''' <summary>Play: the AVI opens in the player set up as start.sh does (xdg-open, ffplay).</summary>
-    <Fact(Skip:="Mono 6.8's Process.Start(file) never runs xdg-open (Win32Exception: Access denied); see the ppt branch report")>
+    <Fact>
     Public Sub M9_PlayOpensTheAviInThePlayer()
         OpenMain()
         Dim avi = MakeAvi("talk.avi", 2), apps = P("share/applications")
