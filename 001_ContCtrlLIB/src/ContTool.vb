@@ -419,6 +419,7 @@ ErrProc:
         listbox.ShowDialog(owner)
 
         C_LIST_MSGBOX = listbox.m_return_flag
+        listbox.Dispose()
 
     End Function
 

@@ -934,8 +934,10 @@ PptCaptureBot:
             phof.m_LoginChkMode = 0
             phof.ShowDialog(Me)
             Dim ret_name As String = ""
+            Dim login_ok As Boolean = phof.checkLogin(ret_name)
+            phof.Dispose()
             ' A failed login ends the whole application at once with End.
-            If phof.checkLogin(ret_name) = False Then
+            If login_ok = False Then
                 C_MSGBOX("このソフトは「制作者会員」の方のみが利用できます。" & vbCrLf & _
                          "一旦「制作者確認」が出来ましたら、" & vbCrLf & _
                          "この起動時確認は行われません。" & vbCrLf & _
@@ -1203,6 +1205,7 @@ PptCaptureBot:
         PPTWindow_mode = fhof.m_ScreenMode
         Capt_MouseMode = fhof.m_MouseMode
         fret = fhof.m_return_flag
+        fhof.Dispose()
         fhof = Nothing
         Return fret
     End Function
@@ -1224,6 +1227,7 @@ PptCaptureBot:
         fhof.ShowDialog(owner)
         fret = fhof.m_return_flag
         m_SEL_HWND = fhof.m_return_hwnd
+        fhof.Dispose()
         fhof = Nothing
         Return fret
     End Function
@@ -1616,6 +1620,7 @@ aviToFlvConvertMes2:
         fhof.ShowDialog(Me)
         Me.Visible = True
 
+        fhof.Dispose()
         fhof = Nothing
 
 
@@ -1831,9 +1836,14 @@ aviToFlvConvertMes2:
 
         Try
             ' The file is opened with its associated player; a failure shows a message and returns
-            ' False. Mono's Process.Start(file) does not hand a file to the desktop's opener, so
-            ' xdg-open is called for it, with the path in "/" form.
-            System.Diagnostics.Process.Start("xdg-open", Chr(34) & FileName.Replace("\", "/") & Chr(34))
+            ' False. Mono's Process.Start(file) does not hand a file to the desktop's opener, so on
+            ' Unix xdg-open is called for it, with the path in "/" form, once the file opens.
+            If Environment.OSVersion.Platform <> PlatformID.Unix Then
+                System.Diagnostics.Process.Start(FileName)
+            Else
+                System.IO.File.OpenRead(FileName).Close()
+                System.Diagnostics.Process.Start("xdg-open", Chr(34) & FileName.Replace("\", "/") & Chr(34))
+            End If
         Catch
             C_MSGBOX("録画(AVI)ファイルの再生に失敗しました。" & vbCrLf & Err.Description, "E", 0, MsgBoxStyle.OkOnly)
             Return False

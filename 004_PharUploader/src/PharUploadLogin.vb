@@ -223,6 +223,7 @@ Public Class PharUploadLogin
                     Dim frmDlg As New PharVerInfoMes
                     frmDlg.Lbl_Message.Text = msg
                     frmDlg.ShowDialog(Me)
+                    frmDlg.Dispose()
                     frmDlg = Nothing
                     If m_LoginChkMode = 0 Then
                         m_LoginFlg = True
@@ -240,6 +241,7 @@ Public Class PharUploadLogin
                     Dim frmDlg As New PharVerInfoMes
                     frmDlg.Lbl_Message.Text = msg
                     frmDlg.ShowDialog(Me)
+                    frmDlg.Dispose()
                     frmDlg = Nothing
                 End If
                 m_LoginFlg = True

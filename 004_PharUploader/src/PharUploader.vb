@@ -99,12 +99,14 @@ Public Class PharUploader
 
         If LoginForm.checkLogin(m_LoginId) = False Then
             Me.Close()
+            LoginForm.Dispose()
             LoginForm = Nothing
             Exit Sub
         End If
         m_Cookie = LoginForm.cookie
         m_proxy = LoginForm.proxy
         m_UserName = LoginForm.m_UserName
+        LoginForm.Dispose()
         LoginForm = Nothing
 
         CTxt_AVIFile.Text = m_AviPath
@@ -1083,6 +1085,7 @@ Public Class PharUploader
             Lbl_Cate_Oya.Text = frm.m_selCategoryOya
             Lbl_Cate_Ko.Text = frm.m_selCategoryKo
         End If
+        frm.Dispose()
         frm = Nothing
     End Sub
 

@@ -359,6 +359,8 @@ Module PharUploaderCommon
         request.Method = C_HTTPMETHOD
         'ContentTypeを"multipart/form-data"にする
         request.ContentType = "multipart/form-data; boundary=" + boundary
+        ' The body is sent as it is written (ContentLength is set), not held in memory first.
+        request.AllowWriteStreamBuffering = False
 
         'Proxy情報を入れる
         request.Proxy = proxy

@@ -87,5 +87,6 @@ Public Class DialogAnswerer
     Public Sub Dispose() Implements IDisposable.Dispose
         tim.Stop()
         tim.Dispose()
+        handled.Clear()
     End Sub
 End Class

@@ -337,7 +337,7 @@ Public Class RecordingTests
         Assert.False(File.Exists(P("talk.wav")) OrElse File.Exists(P("PSAviWork_talk.avi")))
     End Sub
 
-    ''' <summary>Play: the AVI opens in the player set up as start.sh does (xdg-open, ffplay).</summary>
+    ''' <summary>Play: the AVI opens in the player set up as start.sh does (xdg-open, ffplay); a missing one is refused.</summary>
     <Fact>
     Public Sub M9_PlayOpensTheAviInThePlayer()
         OpenMain()
@@ -360,6 +360,11 @@ Public Class RecordingTests
                         Return player <> 0
                     End Function, 20)
             Process.GetProcessById(player).Kill()
+            ' A missing AVI gets the code's own message, as Process.Start's failure gives it on Windows.
+            SetPaths("", P("gone.avi"))
+            ans.Click("OK")
+            Click("CBtn_Avi_Play")
+            Assert.StartsWith("録画(AVI)ファイルの再生に失敗しました。", ans.Messages.Last())
         Finally
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
