@@ -26,4 +26,4 @@ if ! xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id"; the
 fi
 
 cd "$bin"
-LANG=ja_JP.UTF-8 MONO_IOMAP=all mono VelleTixMain.exe
+FONTCONFIG_FILE="$here/stubs/fonts/fonts.conf" LANG=ja_JP.UTF-8 MONO_IOMAP=all mono VelleTixMain.exe

@@ -339,7 +339,8 @@ Public Class CTextCell
     ''' </summary>
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
         ' The base DataGridViewTextBoxCell is not called: under Mono it swaps in its own text box
-        ' and disposes the CTextEditingControl. DataGridView.BeginEdit sets the value and style.
+        ' and disposes the CTextEditingControl. The text is set here, after the column's settings;
+        ' DataGridView.BeginEdit applies the style.
 
         ' 編集コントロールのインスタンスを格納します。 
         Dim column As CTextColumn = CType(Me.DataGridView.Columns(Me.ColumnIndex), CTextColumn)
@@ -358,7 +359,18 @@ Public Class CTextCell
         control.SetFocusBackColor = column.SetFocusBackColor
         control.SetFocusForeColor = column.SetFocusForeColor
         control.ImeMode = column.ImeMode
+        control.Text = CStr(initialFormattedValue)
     End Sub
+
+    ''' <summary>
+    ''' The grid commits an edit before its editor loses the focus, so the value kept is the text as
+    ''' CTxt leaves its box, with the column's LostFocusFormat and LostFocusMaxByte.
+    ''' </summary>
+    Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
+        Dim control As CTextEditingControl = TryCast(Me.DataGridView.EditingControl, CTextEditingControl)
+        If control IsNot Nothing Then formattedValue = control.LeftText()
+        Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+    End Function
 
     Public Overrides ReadOnly Property EditType() As Type
         Get

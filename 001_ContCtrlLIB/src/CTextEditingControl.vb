@@ -10,6 +10,9 @@ Public Class CTextEditingControl
     Private m_DataGridView As DataGridView
     Private m_ValueChanged As Boolean
     Private m_RowIndex As Integer
+    ' True from a leave (or before the first focus) until the next focus: CTxt's leave rules run
+    ' once per focus.
+    Private m_Left As Boolean = True
 
     Public Property EditingControlDataGridView() As DataGridView Implements IDataGridViewEditingControl.EditingControlDataGridView
         Get
@@ -82,12 +85,35 @@ Public Class CTextEditingControl
         End Select
     End Function
 
+    ''' <summary>
+    ''' The editor takes the focus, so CTxt's focus rules run before the grid's selection is set.
+    ''' </summary>
     Public Sub PrepareEditingControlForEdit(ByVal selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
+        Me.Focus()
         If selectAll Then
             Me.SelectAll()
         Else
             Me.SelectionStart = Me.Text.Length
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The text as CTxt leaves the box: its leave rules run now if the box still has the focus.
+    ''' </summary>
+    Friend Function LeftText() As String
+        OnLostFocus(EventArgs.Empty)
+        Return Me.Text
+    End Function
+
+    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        m_Left = False
+        MyBase.OnGotFocus(e)
+    End Sub
+
+    Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
+        If m_Left Then Exit Sub
+        m_Left = True
+        MyBase.OnLostFocus(e)
     End Sub
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)

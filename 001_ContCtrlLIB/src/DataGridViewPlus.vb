@@ -18,6 +18,18 @@ Public Class DataGridViewPlus
         End Set
     End Property
 
+    ''' <summary>
+    ''' Mono starts an edit on the V of Ctrl+V before KeyDown sees the key, so Ctrl+V on the grid
+    ''' itself is handed to KeyDown here.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData = (Keys.Control Or Keys.V) AndAlso Me.Focused Then
+            OnKeyDown(New KeyEventArgs(keyData))
+            Return True
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
     Private Sub DataGridViewPlus_KeyDown(ByVal sender As Object, _
             ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 

@@ -348,7 +348,9 @@ namespace PharCaptMain
                                 frame.Dispose();
                             }
                             frame = GrabFrame();
-                            if (!thumbDone)
+                            // The thumbnail is a frame after the first second, once a window-mode
+                            // show has repainted over where the window selector was.
+                            if (!thumbDone && recWatch.ElapsedMilliseconds >= 1000)
                             {
                                 SaveThumbnail(frame);
                                 thumbDone = true;
@@ -370,6 +372,10 @@ namespace PharCaptMain
                         }
                     }
                     Thread.Sleep(Math.Max(1, (int)(1000 * written / frameRate - recWatch.ElapsedMilliseconds)));
+                }
+                if (!thumbDone && frame != null)
+                {
+                    SaveThumbnail(frame);       // a recording shorter than a second
                 }
             }
             catch (Exception ex)
@@ -497,7 +503,8 @@ namespace PharCaptMain
 
         private static long FreeSpace(string path)
         {
-            return new DriveInfo(Path.GetPathRoot(path)).AvailableFreeSpace;
+            // Mono picks the mount that holds the full path; .NET takes its root itself.
+            return new DriveInfo(Path.GetFullPath(path)).AvailableFreeSpace;
         }
 
         private static int CaptError(string mes)

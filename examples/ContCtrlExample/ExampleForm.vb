@@ -46,7 +46,6 @@ Public Class ExampleForm
         Me.CTxt_Kingaku.InputMode = CTxt.InputModes.数値のみ符号あり
         Me.CTxt_Kingaku.FormatValueType = CTxt.FormatValueTypes.数値
         Me.CTxt_Kingaku.LostFocusFormat = "#,##0"
-        Me.CTxt_Kingaku.LostFocusMaxByte = 10
         Me.CTxt_Kingaku.SelectedTextFlg = True
         Me.CTxt_Kingaku.SetFocusBackColor = Color.LightYellow
         Me.CTxt_Kingaku.SetFocusForeColor = Color.Blue
@@ -60,11 +59,11 @@ Public Class ExampleForm
         '
         'CBtn_Msg
         '
+        Me.CBtn_Msg.Text = "ボタン"
         Me.CBtn_Msg.Location = New Point(236, 8)
         Me.CBtn_Msg.Size = New Size(110, 30)
         Me.CBtn_Msg.LabelBackColor = Color.SkyBlue
         Me.CBtn_Msg.LabelBlinkColor = Color.RoyalBlue
-        Me.CBtn_Msg.Text = "ボタン"
         Me.CBtn_Msg.TabIndex = 2
         '
         'CScr_Label

@@ -265,15 +265,17 @@ namespace Microsoft.Office.Interop.PowerPoint
             if (e.Button == MouseButtons.Left) Next();
         }
 
-        protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
+        // Keys come here, not to ProcessCmdKey, which Mono does not call inside Application.DoEvents
+        // (the recording's loop).
+        protected override void OnKeyDown(KeyEventArgs e)
         {
-            switch (keyData)
+            base.OnKeyDown(e);
+            switch (e.KeyData)
             {
-                case Keys.Right: case Keys.Down: case Keys.PageDown: case Keys.Space: case Keys.Enter: Next(); return true;
-                case Keys.Left: case Keys.Up: case Keys.PageUp: case Keys.Back: Previous(); return true;
-                case Keys.Escape: Close(); return true;
+                case Keys.Right: case Keys.Down: case Keys.PageDown: case Keys.Space: case Keys.Enter: Next(); break;
+                case Keys.Left: case Keys.Up: case Keys.PageUp: case Keys.Back: Previous(); break;
+                case Keys.Escape: Close(); break;
             }
-            return base.ProcessCmdKey(ref msg, keyData);
         }
 
         protected override void OnPaint(PaintEventArgs e)

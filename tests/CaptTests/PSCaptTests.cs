@@ -60,22 +60,44 @@ public class PSCaptTests : IDisposable
         using (Process p = Process.Start(si)) p.WaitForExit();
     }
 
-    [Fact]
-    public void RecordsDesktopWithoutMicToAviAndThumbnail()
+    static void Pump(int ms)
     {
-        Assert.Equal(0, Start(true, (int)GetDesktopWindow()));
+        Stopwatch sw = Stopwatch.StartNew();
+        while (sw.ElapsedMilliseconds < ms) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(10); }
+    }
+
+    /// <summary>The desktop is red for the first half second and blue after: the thumbnail is blue.</summary>
+    [Fact]
+    public void RecordsDesktopWithoutMicToAviAndThumbnailAfterTheFirstSecond()
+    {
         Rectangle screen = System.Windows.Forms.SystemInformation.VirtualScreen;
-        Assert.Equal(new[] { screen.Top, screen.Left, screen.Bottom, screen.Right }, new[] { top, left, bottom, right });
-        while (PSCapt.SC_Capt_Ready_Go() < 1) Thread.Sleep(10);
-        PSCapt.SC_Capt_Go();
-        Thread.Sleep(2000);
-        Assert.Equal(0, Info());
-        PSCapt.SC_CaptStop();
+        using (System.Windows.Forms.Form cover = new System.Windows.Forms.Form())
+        {
+            cover.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None;
+            cover.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
+            cover.Bounds = screen;
+            cover.BackColor = Color.Red;
+            cover.Show();
+            Pump(500);
+            Assert.Equal(0, Start(true, (int)GetDesktopWindow()));
+            Assert.Equal(new[] { screen.Top, screen.Left, screen.Bottom, screen.Right }, new[] { top, left, bottom, right });
+            while (PSCapt.SC_Capt_Ready_Go() < 1) Thread.Sleep(10);
+            PSCapt.SC_Capt_Go();
+            Pump(500);
+            cover.BackColor = Color.Blue;
+            Pump(1500);
+            Assert.Equal(0, Info());
+            PSCapt.SC_CaptStop();
+        }
         Assert.Equal(1, Info());
         double dur = double.Parse(Probe("rec.avi", "format=duration"), System.Globalization.CultureInfo.InvariantCulture);
         Assert.InRange(dur, 1.6, 2.6);
         Assert.Equal(screen.Width + "," + screen.Height, Probe("rec.avi", "stream=width,height"));
-        Assert.True(File.Exists("rec.jpg"));
+        using (Bitmap jpg = new Bitmap("rec.jpg"))
+        {
+            Color c = jpg.GetPixel(jpg.Width / 2, jpg.Height / 2);
+            Assert.True(c.B > 200 && c.R < 60, c.ToString());
+        }
     }
 
     [Fact]

@@ -3,7 +3,7 @@ Imports ContCtrlLIB
 Imports ContCtrlLIB.ContTool
 
 ''' <summary>001_ContCtrlLIB controls and dialogs (L1, L2, L4-L11, L19). Focus moves through keybd_event
-''' (L1/L2/L5) are Win32Tests' part; L3 is the lead's.</summary>
+''' (L1/L2/L5) and grid edits and pastes by real keys (L3/L4) are Win32Tests' part.</summary>
 Public Class ContCtrlControlTests
     Implements IDisposable
 
@@ -225,26 +225,6 @@ Public Class ContCtrlControlTests
         Clipboard.SetText(text)
         g.CurrentCell = g(x, y)
         Fire(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
-    End Sub
-
-    <Fact>
-    Public Sub L4_DataGridViewPlus_DeleteAndPaste()
-        Using f As New Form
-            Dim g As DataGridViewPlus = Grid(f, 3, False)
-            Dim ended As New List(Of Point)
-            AddHandler g.CellEndEdit, Sub(s, e) ended.Add(New Point(e.ColumnIndex, e.RowIndex))
-            Paste(g, 0, 0, "a" & vbTab & "b" & vbCrLf & "c" & vbTab & "d" & vbCrLf)
-            Assert.Equal("a,b,|c,d,|,,", Cells(g))
-            Assert.Equal(4, ended.Count)
-            g.CurrentCell = g(1, 1)
-            Fire(g, "OnKeyDown", New KeyEventArgs(Keys.Delete))
-            Assert.Equal("a,b,|c,,|,,", Cells(g))
-            Assert.Equal(New Point(1, 1), ended.Last())
-            ' Without PasteMode, Ctrl+V does nothing.
-            g.PasteMode = DataGridViewPlus.PasteModes.なし
-            Paste(g, 2, 2, "z")
-            Assert.Equal("a,b,|c,,|,,", Cells(g))
-        End Using
     End Sub
 
     <Fact>

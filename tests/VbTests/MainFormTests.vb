@@ -126,29 +126,6 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub L3_TextColumnCellEditsThroughCTxtRules()
-        Using f As New Form, grid As New DataGridView
-            Dim col As New ContCtrlLIB.CTextColumn
-            col.InputMode = ContCtrlLIB.CTextColumn.InputModes.数値のみ符号無し整数
-            col.LostFocusMaxByte = 4
-            grid.Columns.Add(col)
-            grid.Rows.Add()
-            f.Controls.Add(grid)
-            f.Show()
-            grid.CurrentCell = grid(0, 0)
-            Assert.True(grid.BeginEdit(True))
-            Dim editor = Assert.IsType(Of ContCtrlLIB.CTextEditingControl)(grid.EditingControl)
-            Assert.Equal(ContCtrlLIB.CTxt.InputModes.数値のみ符号無し整数, editor.InputMode)
-            editor.Focus()
-            Application.DoEvents()
-            editor.Text = "12a3"
-            Assert.Equal("123", editor.Text)
-            grid.EndEdit()
-            Assert.Equal("123", grid(0, 0).Value)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub M11_CloseAsksForConfirmation()
         Using dlg As New DialogAnswerer
             Dim main = OpenInTrial(dlg)

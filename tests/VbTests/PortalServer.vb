@@ -25,14 +25,34 @@ Public Class PortalServer
 
     ''' <summary>Starts openbox unless the display has a window manager.</summary>
     Public Sub EnsureWindowManager()
-        If Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") Then Return
+        Dim started As Process = StartWindowManager()
+        If started Is Nothing Then Return
         If wm IsNot Nothing AndAlso Not wm.HasExited Then wm.Kill()
-        wm = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
+        wm = started
+    End Sub
+
+    ''' <summary>openbox, started and ready, when the display has no window manager; else Nothing.</summary>
+    Public Shared Function StartWindowManager() As Process
+        If HasWindowManager() Then Return Nothing
+        Dim started As Process = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
         Dim till As Date = Now.AddSeconds(10)
-        Do Until Sh("xprop", "-root _NET_SUPPORTING_WM_CHECK").Contains("window id") OrElse Now > till
+        Do Until HasWindowManager() OrElse Now > till
             Threading.Thread.Sleep(100)
         Loop
-    End Sub
+        Return started
+    End Function
+
+    ''' <summary>The root names the manager's window; a killed manager leaves the name of a window that is gone.</summary>
+    Private Shared Function HasWindowManager() As Boolean
+        Dim id As String = XProp("-root _NET_SUPPORTING_WM_CHECK").Split("#"c).Last().Trim()
+        Return id.StartsWith("0x") AndAlso XProp("-id " & id & " _NET_SUPPORTING_WM_CHECK").Contains("window id")
+    End Function
+
+    Private Shared Function XProp(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xprop", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Return p.StandardOutput.ReadToEnd()
+        End Using
+    End Function
 
     Public Sub Start()
         ' "export http_proxy=http://127.0.0.1:N https_proxy=..."

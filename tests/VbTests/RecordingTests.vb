@@ -145,6 +145,12 @@ Public Class RecordingTests
         Return If(t.StartsWith("録画時間 00:00:"), CInt(Val(t.Substring(11, 2))), -1)
     End Function
 
+    ''' <summary>Seconds PSCapt has recorded (-1 unless it is recording).</summary>
+    Private Shared Function CaptSeconds() As Integer
+        Dim secs As Integer, free, size As Long
+        Return If(PharCaptMain.PSCapt.SC_CaptInfo(secs, free, size) = 0, secs, -1)
+    End Function
+
     Private Function Recorded(ByVal body As String) As Boolean
         Return File.Exists(P(body & ".avi")) AndAlso New FileInfo(P(body & ".avi")).Length > 0 AndAlso
                File.Exists(P(body & ".jpg")) AndAlso Not File.Exists(P(body & ".wav"))
@@ -404,8 +410,8 @@ Public Class RecordingTests
 
     ''' <summary>
     ''' PptCapture's results: -1 with its message when PowerPoint can't open the file, 2 when the
-    ''' window selector is cancelled (PowerPoint closed), 1 when the show window is closed while
-    ''' recording (PowerPoint lost), 4 at the trial's 2-minute limit.
+    ''' window selector is cancelled (PowerPoint closed), 1 when Esc ends the show while recording
+    ''' (PowerPoint lost), 4 at the trial's 2-minute limit.
     ''' </summary>
     <Fact>
     Public Sub PptCaptureResultCodes()
@@ -423,22 +429,65 @@ Public Class RecordingTests
         Assert.Equal(2, main.PptCapture())
         Assert.Null(Show())
 
-        ans.Handle(start).Handle(Sub(f) Ctl(Of Button)(f, "CBtn_Yes").PerformClick())
-        during.When(Function() Recording() >= 2, Sub() Show().Close())
-        Assert.Equal(1, main.PptCapture())
+        Dim fullScreen As Action(Of Form) = Sub(f)
+                                                Ctl(Of RadioButton)(f, "Radio_ScreenMode_1").Checked = True
+                                                start(f)
+                                            End Sub
+        ' Esc to the show, which has the keys under a window manager as start.sh runs it.
+        Dim wm As Process = PortalServer.StartWindowManager()
+        Try
+            ans.Handle(fullScreen).Click("OK")
+            during.When(Function() CaptSeconds() >= 1, Sub() Process.Start("xdotool", "key Escape"))
+            Assert.Equal(1, main.PptCapture())
+        Finally
+            If wm IsNot Nothing Then wm.Kill()
+        End Try
         Assert.True(Recorded("talk"))
 
         Txt("CTxt_File_Output").Text = P("limit.avi")
-        ans.Handle(Sub(f)
-                       Ctl(Of RadioButton)(f, "Radio_ScreenMode_1").Checked = True
-                       start(f)
-                   End Sub).Click("OK")
+        ans.Handle(fullScreen).Click("OK")
         Dim watch = Stopwatch.StartNew()
         Dim result As Integer = main.PptCapture()
         Assert.True(result = 4, result & ": " & CStr(MainFormTests.Field(main, "ErrorMessages")))
         Assert.InRange(watch.Elapsed.TotalSeconds, 121, 180)
         Assert.True(Recorded("limit"))
         Assert.Null(Show())
+    End Sub
+
+    ''' <summary>
+    ''' Low disk on the AVI's own file system (a small ext4 image mounted by loop): the free space
+    ''' PSCapt reports is that file system's, as df gives it, and filling it ends with 3.
+    ''' </summary>
+    <Fact>
+    Public Sub LowDiskOnTheAvisOwnFileSystemEndsWith3()
+        OpenMain()
+        Dim img = P("small.img"), mnt = P("small")
+        Directory.CreateDirectory(mnt)
+        Using fs = File.Create(img)
+            fs.SetLength(48L * 1024 * 1024)
+        End Using
+        Run("mkfs.ext4", "-q """ & img & """")
+        Run("mount", "-o loop """ & img & """ """ & mnt & """")
+        Try
+            SetPaths(MakePptx("talk.pptx", 2), Path.Combine(mnt, "talk.avi"))
+            Dim free As Long = -1, df As Long = 0
+            ans.Handle(Sub(f)
+                           Ctl(Of RadioButton)(f, "Radio_ScreenMode_1").Checked = True
+                           Ctl(Of Button)(f, "CBtn_Slide_Capt_Start").PerformClick()
+                       End Sub).Click("OK")
+            during.When(Function() CaptSeconds() >= 1,
+                        Sub()
+                            Dim secs As Integer, size As Long
+                            PharCaptMain.PSCapt.SC_CaptInfo(secs, free, size)
+                            df = Win32Tests.Df(mnt)(1)
+                            File.WriteAllBytes(Path.Combine(mnt, "fill"), New Byte(CInt(df - 12L * 1024 * 1024)) {})
+                        End Sub)
+            Assert.Equal(3, main.PptCapture())
+            Assert.InRange(free, df - 2097152, df + 2097152)
+        Finally
+            Environment.CurrentDirectory = cwd     ' PptCapture works in the AVI's folder
+            Run("umount", """" & mnt & """")
+        End Try
     End Sub
 
     ''' <summary>A merge that fails (the WAV holds no sound) puts the original AVI back.</summary>

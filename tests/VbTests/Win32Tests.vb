@@ -3,8 +3,9 @@ Imports ContCtrlLIB.ContTool
 
 ''' <summary>
 ''' Jobs that pass through the Windows API stand-ins (stubs/win32) and the System.Management one:
-''' focus moves by keybd_event (L1, L2, L5), disk sizes (L16), the serial port (L17) and the
-''' uploader's AVI time (U2). Keys go through the X server (xdotool) to a shown form.
+''' focus moves by keybd_event (L1, L2, L5), grid edits and pastes by real keys (L3, L4), disk
+''' sizes (L16), the serial port (L17) and the uploader's AVI time (U2). Keys go through the X
+''' server (xdotool) to a shown form.
 ''' </summary>
 Public Class Win32Tests
 
@@ -115,8 +116,84 @@ Public Class Win32Tests
         Assert.Equal(1, clicks)
     End Sub
 
+    ''' <summary>A real click on a grid cell that is not the current one: it becomes current and the
+    ''' grid takes the focus (Mono starts an edit on a click at the current cell).</summary>
+    Private Shared Sub ClickCell(ByVal f As Form, ByVal g As DataGridView, ByVal x As Integer, ByVal y As Integer)
+        Dim p As Point = CType(f.Invoke(New Func(Of Point)(Function() g.PointToScreen(g.GetCellDisplayRectangle(x, y, False).Location + New Size(20, 8)))), Point)
+        Run("xdotool", String.Format("mousemove {0} {1} click 1", p.X, p.Y))
+        Threading.Thread.Sleep(300)
+    End Sub
+
+    Private Shared Sub Strokes(ByVal ParamArray keys As String())
+        For Each k In keys
+            Run("xdotool", k)
+            Threading.Thread.Sleep(300)
+        Next
+    End Sub
+
+    Private Shared Sub SetClipboard(ByVal f As Form, ByVal text As String)
+        f.Invoke(New Action(Sub() Clipboard.SetText(text)))
+    End Sub
+
+    <Fact>
+    Public Sub L3_GridCellEditedByKeysKeepsValueFiltersAndLeavesFormatted()
+        Dim g As New DataGridView With {.Size = New Size(280, 150)}
+        g.Columns.Add(New CTextColumn With {.InputMode = CTextColumn.InputModes.数値のみ符号無し整数, .FormatValueType = CTextColumn.FormatValueTypes.数値, .LostFocusFormat = "#,##0"})
+        g.Columns.Add(New CTextColumn With {.InputMode = CTextColumn.InputModes.英字のみ, .LostFocusMaxByte = 4})
+        g.Rows.Add(3)
+        g(0, 0).Value = "1,234"
+        Dim seen As Object() = Nothing
+        OnForm({g}, Sub(f)
+                        ' F2 then Enter keeps the value.
+                        ClickCell(f, g, 1, 1)
+                        ClickCell(f, g, 0, 0)
+                        Strokes("key F2", "key Return")
+                        ' Typed into the next row: the letter is refused, the value leaves formatted.
+                        ClickCell(f, g, 0, 1)
+                        Strokes("type 77a123", "key Return")
+                        ' Pasted into the letters column: digits filtered out, then the byte limit.
+                        ClickCell(f, g, 1, 0)
+                        SetClipboard(f, "ab1cdef")
+                        Strokes("key F2", "key ctrl+v", "key Return")
+                        seen = CType(f.Invoke(New Func(Of Object())(Function() {g(0, 0).Value, g(0, 1).Value, g(1, 0).Value})), Object())
+                    End Sub)
+        Assert.Equal(New Object() {"1,234", "77,123", "abcd"}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub L4_DataGridViewPlus_CtrlVPastesABlockDeleteClears()
+        Dim g As New DataGridViewPlus With {.Size = New Size(280, 150), .PasteMode = DataGridViewPlus.PasteModes.あり, .AllowUserToAddRows = False}
+        For i = 1 To 3
+            g.Columns.Add(New CTextColumn)
+        Next
+        g.Rows.Add(3)
+        g.Columns(1).ReadOnly = True
+        g(1, 0).Value = "keep"
+        Dim ended As Integer = 0
+        AddHandler g.CellEndEdit, Sub() ended += 1
+        Dim cells = Function() String.Join("|", g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(",", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))))
+        Dim seen As New List(Of String)
+        OnForm({g}, Sub(f)
+                        ClickCell(f, g, 2, 0)
+                        ClickCell(f, g, 0, 0)
+                        ended = 0
+                        SetClipboard(f, "a" & vbTab & "b" & vbTab & "c" & vbCrLf & "d" & vbTab & "e" & vbTab & "f" & vbCrLf & "g" & vbTab & "h" & vbTab & "i")
+                        Strokes("key ctrl+v")
+                        seen.Add(CStr(f.Invoke(cells)) & " " & ended)
+                        ' Delete clears a cell; without PasteMode, Ctrl+V pastes nothing.
+                        ClickCell(f, g, 2, 2)
+                        Strokes("key Delete")
+                        f.Invoke(New Action(Sub() g.PasteMode = DataGridViewPlus.PasteModes.なし))
+                        ClickCell(f, g, 0, 2)
+                        Strokes("key ctrl+v")
+                        seen.Add(CStr(f.Invoke(cells)))
+                    End Sub)
+        ' Each pasted cell ends as an edit would.
+        Assert.Equal({"a,keep,c|d,,f|g,,i 6", "a,keep,c|d,,f|g,,"}, seen)
+    End Sub
+
     ''' <summary>df's size and available bytes of the file system holding path.</summary>
-    Private Shared Function Df(ByVal path As String) As Long()
+    Friend Shared Function Df(ByVal path As String) As Long()
         Dim line = Run("df", "-B1 --output=size,avail " & path).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)(1)
         Return line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) CLng(s)).ToArray()
     End Function
