@@ -217,7 +217,7 @@ Public Class ContCtrlControlTests
         Return g
     End Function
 
-    Private Shared Function Cells(ByVal g As DataGridView) As String
+    Friend Shared Function Cells(ByVal g As DataGridView) As String
         Return String.Join("|", g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(",", r.Cells.Cast(Of DataGridViewCell)().Select(Function(x) CStr(x.Value)))))
     End Function
 

@@ -171,7 +171,7 @@ Public Class Win32Tests
         g(1, 0).Value = "keep"
         Dim ended As Integer = 0
         AddHandler g.CellEndEdit, Sub() ended += 1
-        Dim cells = Function() String.Join("|", g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(",", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))))
+        Dim cells = Function() ContCtrlControlTests.Cells(g)
         Dim seen As New List(Of String)
         OnForm({g}, Sub(f)
                         ClickCell(f, g, 2, 0)
