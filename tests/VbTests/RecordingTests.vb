@@ -156,24 +156,14 @@ Public Class RecordingTests
                File.Exists(P(body & ".jpg")) AndAlso Not File.Exists(P(body & ".wav"))
     End Function
 
-    ''' <summary>Runs Debian's ffmpeg tools (test data and checks).</summary>
-    Private Shared Function Run(ByVal exe As String, ByVal args As String) As String
-        Dim si As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Using pr = Process.Start(si)
-            Dim out = pr.StandardOutput.ReadToEnd()
-            pr.WaitForExit()
-            Return out
-        End Using
-    End Function
-
     Private Function MakeAvi(ByVal name As String, ByVal seconds As Integer) As String
-        Run("ffmpeg", "-y -loglevel error -f lavfi -i testsrc=duration=" & seconds & ":size=640x480:rate=25 -c:v mjpeg """ & P(name) & """")
+        Win32Tests.Run("ffmpeg", "-y -loglevel error -f lavfi -i testsrc=duration=" & seconds & ":size=640x480:rate=25 -c:v mjpeg """ & P(name) & """")
         Return P(name)
     End Function
 
     ''' <summary>The kinds of stream in a media file, e.g. "video,audio".</summary>
     Private Shared Function Streams(ByVal file As String) As String
-        Return String.Join(",", Run("ffprobe", "-v error -show_entries stream=codec_type -of csv=p=0 """ & file & """").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+        Return String.Join(",", Win32Tests.Run("ffprobe", "-v error -show_entries stream=codec_type -of csv=p=0 """ & file & """").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
     End Function
 
     Private Shared Function Open(Of T As Form)() As T
@@ -335,7 +325,7 @@ Public Class RecordingTests
     Public Sub M8_MergeButtonPutsTheWavIntoTheAvi()
         OpenMain()
         SetPaths("", MakeAvi("talk.avi", 2))
-        Run("ffmpeg", "-y -loglevel error -f lavfi -i sine=duration=2 """ & P("talk.wav") & """")
+        Win32Tests.Run("ffmpeg", "-y -loglevel error -f lavfi -i sine=duration=2 """ & P("talk.wav") & """")
         ans.Click("Yes").Click("OK")
         Click("CBtn_Exec_ffmpeg_merge")
         Assert.Equal("音声ファイル結合が正常に終了しました。", ans.Messages.Last())
@@ -354,7 +344,7 @@ Public Class RecordingTests
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", P("share"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", P("config"))
         Try
-            Run("xdg-mime", "default ffplay.desktop video/x-msvideo")
+            Win32Tests.Run("xdg-mime", "default ffplay.desktop video/x-msvideo")
             SetPaths("", avi)
             ans.Click("OK")
             Click("CBtn_Avi_Play")
@@ -466,8 +456,8 @@ Public Class RecordingTests
         Using fs = File.Create(img)
             fs.SetLength(48L * 1024 * 1024)
         End Using
-        Run("mkfs.ext4", "-q """ & img & """")
-        Run("mount", "-o loop """ & img & """ """ & mnt & """")
+        Win32Tests.Run("mkfs.ext4", "-q """ & img & """")
+        Win32Tests.Run("mount", "-o loop """ & img & """ """ & mnt & """")
         Try
             SetPaths(MakePptx("talk.pptx", 2), Path.Combine(mnt, "talk.avi"))
             Dim free As Long = -1, df As Long = 0
@@ -486,7 +476,7 @@ Public Class RecordingTests
             Assert.InRange(free, df - 2097152, df + 2097152)
         Finally
             Environment.CurrentDirectory = cwd     ' PptCapture works in the AVI's folder
-            Run("umount", """" & mnt & """")
+            Win32Tests.Run("umount", """" & mnt & """")
         End Try
     End Sub
 

@@ -9,7 +9,8 @@ Imports ContCtrlLIB.ContTool
 ''' </summary>
 Public Class Win32Tests
 
-    Private Shared Function Run(ByVal file As String, ByVal args As String) As String
+    ''' <summary>Runs a tool of the machine (xdotool, df, ffmpeg, mount); returns its standard output.</summary>
+    Friend Shared Function Run(ByVal file As String, ByVal args As String) As String
         Dim psi As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using p = Process.Start(psi)
             Dim out = p.StandardOutput.ReadToEnd()
