@@ -314,9 +314,9 @@ Public Class CTextColumn : Inherits DataGridViewColumn
         Set(ByVal value As DataGridViewCell)
 
             ' セルの種類のチェックを行います。 
-            If (value IsNot Nothing) AndAlso (Not value.[GetType]().IsAssignableFrom(GetType(CTextCell))) Then
-                ' Accepts Nothing, or a cell of a type that CTextCell is assignable to, that is
-                ' CTextCell or one of its base types; anything else throws.
+            If (value IsNot Nothing) AndAlso (Not GetType(CTextCell).IsAssignableFrom(value.[GetType]())) Then
+                ' Accepts Nothing, or a CTextCell or a cell of a type derived from it; anything else
+                ' throws.
                 Throw New InvalidCastException("Must be a CTextCell")
             End If
             MyBase.CellTemplate = value

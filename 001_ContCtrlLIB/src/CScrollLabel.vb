@@ -294,7 +294,7 @@ Public Class CScrollLabel
             End If
             ' ImageUnder starts text below the picture and ImageRight starts it after the
             ' picture's width. ImageRide overlays it at the same origin. The measured size starts
-            ' from that offset.
+            ' from the picture's own size.
             Select Case m_textpos
                 Case TextPos.ImageUnder
                     m_top = m_Picture.Size.Height
@@ -306,8 +306,8 @@ Public Class CScrollLabel
                     m_top = 0
                     m_left = 0
             End Select
-            m_ysize = m_top
-            m_xsize = m_left
+            m_ysize = m_Picture.Size.Height
+            m_xsize = m_Picture.Size.Width
         Else
             m_top = 0
             m_left = 0
@@ -398,8 +398,9 @@ Public Class CScrollLabel
                 If m_xsize <= temp_xsize Then m_xsize = temp_xsize
             Next
             ' For example, 3 lines with font height 12, spacing 2 and a decoration give m_top +
-            ' 3*(12+2+2) = m_top + 48. An empty array gives just m_top.
-            m_ysize = m_top + (m_texts.Length * (Me.Font.Height + m_gyoukan + fi * 2))
+            ' 3*(12+2+2) = m_top + 48. An empty array gives just m_top. The taller of this and
+            ' the picture is the height.
+            temp_ysize = m_top + (m_texts.Length * (Me.Font.Height + m_gyoukan + fi * 2))
             If m_ysize <= temp_ysize Then m_ysize = temp_ysize
             fb.Dispose()
             fcon.Dispose()
@@ -411,6 +412,9 @@ Public Class CScrollLabel
                 If HSc_Image.Visible = True Then HSc_Image.Visible = False
                 If VSc_Image.Visible = False Then VSc_Image.Visible = True
                 VSc_Image.Maximum = m_ysize + Me.Height
+                ' Content that shrank while scrolled puts the offset back in the drag's range.
+                If m_ysize + m_h_y < 0 Then m_h_y = m_ysize * -1
+                If m_h_y > Me.Height Then m_h_y = Me.Height
                 ' The bar value is Height minus the offset. An offset of Height maps to 0 and an
                 ' offset of -m_ysize maps to Maximum, which matches the range the drag clamps to.
                 VSc_Image.Value = (m_h_y - Me.Height) * -1
@@ -419,6 +423,8 @@ Public Class CScrollLabel
                 If HSc_Image.Visible = False Then HSc_Image.Visible = True
                 If VSc_Image.Visible = True Then VSc_Image.Visible = False
                 HSc_Image.Maximum = m_xsize + Me.Width
+                If m_xsize + m_h_x < 0 Then m_h_x = m_xsize * -1
+                If m_h_x > Me.Width Then m_h_x = Me.Width
                 ' The bar value is Width minus the offset. For example, with Width 304 and m_h_x
                 ' -100 the value is 404, out of a Maximum of m_xsize + 304.
                 HSc_Image.Value = (m_h_x - Me.Width) * -1

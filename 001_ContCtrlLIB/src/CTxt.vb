@@ -311,6 +311,8 @@ L0:
     Private m_press_eventcancel As Boolean
     Private Sub CTxt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
+        ' Up and Down raise no KeyPress, so a flag they set must not reach a later key.
+        m_press_eventcancel = False
         If m_NextTab Then
             ' In a Multiline box, keys pressed with Ctrl held are left to the TextBox's normal
             ' handling.
@@ -516,6 +518,7 @@ End Function
                 Case Chr(13), Chr(10), Chr(9)
                     If Me.Multiline And Mid$(BufferStr, jCnt, 2) = ControlChars.CrLf Then
                         jCnt = jCnt + 1
+                        i = i + 1
                         GoTo ToCheck_Next
 
                     End If

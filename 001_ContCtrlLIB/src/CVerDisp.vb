@@ -107,8 +107,10 @@ Imports System.ComponentModel
                 '通常の画面表示に戻す
                 Picture_Image.Top = 0
                 Picture_Image.Left = 0
-                Picture_Image.Height = m_Picture.Height + yohaku
-                Picture_Image.Width = m_Picture.Width + yohaku
+                If m_Picture IsNot Nothing Then
+                    Picture_Image.Height = m_Picture.Height + yohaku
+                    Picture_Image.Width = m_Picture.Width + yohaku
+                End If
             Else
                 Picture_Image.Image = m_HidePicture
                 Picture_Image.SizeMode = PictureBoxSizeMode.AutoSize

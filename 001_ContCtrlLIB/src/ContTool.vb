@@ -122,6 +122,8 @@ Public Module ContTool
                         If IntLP = Len(Str_CsvData) Then
                         Else
                             str_Data(IntIdx) = str_Data(IntIdx) & strOne
+                            ' A doubled quote stands for one: its second quote is skipped.
+                            If Mid(Str_CsvData, IntLP + 1, 1) = Chr(34) Then IntLP = IntLP + 1
                         End If
                     End If
                 End If
@@ -1313,7 +1315,7 @@ ErrProc:
 
     Private Declare Function ReadFile Lib "kernel32.dll" (ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Boolean
 
-    Private Declare Function WriteFile Lib "kernel32.dll" (ByVal hFile As Integer, ByVal lpBuffer As String, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Boolean
+    Private Declare Function WriteFile Lib "kernel32.dll" (ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Boolean
 
     Private Declare Function EscapeCommFunction Lib "kernel32.dll" (ByVal hFile As Integer, _
     ByVal ifunc As Long) As Boolean
@@ -1336,7 +1338,7 @@ ErrProc:
     Const OPEN_EXISTING = 3
 
     Dim m_open232C As Integer
-    Dim op As Integer = 0
+    Dim op As Integer = -1
     Dim rtimeout As Integer = 1
     Dim wtimeout As Integer = 1
 
@@ -1344,7 +1346,7 @@ ErrProc:
         Dim commTimeOut As COMMTIMEOUTS
         Dim COM_NAME As String
         Dim ret As Boolean
-        COM_NAME = "COM" & port
+        COM_NAME = "\\.\COM" & port
         C232C_close()
         '*   通信ポートをオープン
         op = CreateFile(COM_NAME, GENERIC_READ Or GENERIC_WRITE, 0, 0, OPEN_EXISTING, 0, 0)
@@ -1406,7 +1408,7 @@ ErrProc:
     End Function
     Public Sub C232C_close()
 
-        If op <> -1 And m_open232C <> 0 Then
+        If op <> -1 Then
             CloseHandle(op)
         End If
         op = -1
@@ -1436,6 +1438,7 @@ ErrProc:
         rbyte = 0
         Do
             rbyte = 0
+            If i > UBound(bytebuff) Then ReDim Preserve bytebuff(i + 1024)
             rc = ReadFile(op, bytebuff(i), 1, rbyte, 0)
             If rbyte <= 0 And timeout <> 0 Then
                 Return -1
@@ -1477,7 +1480,7 @@ ErrProc:
         wbyte = 0
         Do
             wbyte = 0
-            rc = WriteFile(op, MidB(writebuff, i + 1), 1, wbyte, 0)
+            rc = WriteFile(op, MidBByte(writebuff, i + 1), 1, wbyte, 0)
             If wbyte <= 0 And timeout <> 0 Then
                 Return -1
             ElseIf wbyte <= 0 And timeout = 0 Then

@@ -1537,6 +1537,7 @@ aviToFlvConvertMes2:
                     End Try
 
                     ffmpeg.WaitForExit()
+                    ffmpeg.Dispose()
 
                     C_Now_Exec_Win_Unload()
                     Return 1
@@ -1554,8 +1555,10 @@ aviToFlvConvertMes2:
         '変換終了チェック
         If ffmpeg.ExitCode <> 0 Then
             ErrorMessages = "録画(AVI)→動画(FLV)変換処理に失敗しました。" & vbCrLf & Err.Description
+            ffmpeg.Dispose()
             Return -1
         End If
+        ffmpeg.Dispose()
 
         Return 0
 
@@ -1922,7 +1925,11 @@ aviToFlvConvertMes2:
         End If
 
         tempfilename = avifiledir & "\" & "PSAviWork_" & avifilebody
-        C_FileRename(avifilename, tempfilename)
+        If Not C_FileRename(avifilename, tempfilename) Then
+            C_MSGBOX("録画(AVI)ファイルを作業ファイル名に変更できません。" & vbCrLf & _
+                     tempfilename, "E", 0, MsgBoxStyle.OkOnly)
+            Return
+        End If
 
         wp = AviMargeWaveConvert(tempfilename, wavfilename, avifilename)
         Select Case wp

@@ -120,7 +120,6 @@ Public Class PharDispSlideCtrl
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        MyBase.WndProc(m)
         Const WM_NCLBUTTONDBLCLK As Integer = &HA3
         Const WM_NCHITTEST As Integer = &H84
         Const HTCLIENT As Integer = 1
@@ -128,6 +127,7 @@ Public Class PharDispSlideCtrl
         If m.Msg = WM_NCLBUTTONDBLCLK Then
             Return
         End If
+        MyBase.WndProc(m)
         ' With no border or caption, reporting client-area hits as caption lets the user drag the
         ' bar from any empty spot. The base call runs first so m.Result already holds its hit-test
         ' answer.

@@ -114,7 +114,7 @@ Public Class PharDispWindowSel
     Private Declare Function GetCursorPos Lib "user32" _
                     (ByRef lpPoint As APIPOINT) As Long
 
-    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Long
+    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Short
 
     Private Declare Function UpdateWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 
@@ -299,6 +299,8 @@ Public Class PharDispWindowSel
         Else
             r1 = OldSelectRect
             Me.InvalidateRect(IntPtr.Zero, OldSelectRect, False)
+            ReleaseDC(0, DestDC)
+            p.Dispose()
             Return
         End If
 
@@ -308,6 +310,8 @@ Public Class PharDispWindowSel
         g.DrawRectangle(p, r1.left, r1.top, r1.right - r1.left, r1.bottom - r1.top)
 
         g.Dispose()
+        ReleaseDC(0, DestDC)
+        p.Dispose()
     End Sub
     ''' <summary>
     ''' Reads up to 255 ANSI characters into a space-filled buffer. Trim drops the leftover padding,

@@ -50,14 +50,15 @@ namespace PharCaptMain
             // WaveIn録音デバイスをオープンする
             if (!sendCommand(MCICMD_OPEN))
             {
-                // The device is closed after any failed step so a later start is not blocked by a
-                // half-opened alias.
-                sendCommand(MCICMD_CLOSE);
+                // A failed open leaves no alias of its own, and the alias may be a recording
+                // still running, so nothing is closed here.
                 return false;
             };
             // フォーマットの変更
             if (!sendCommand(MCICMD_SET))
             {  
+                // The device is closed after any later failed step so a later start is not
+                // blocked by a half-opened alias.
                 sendCommand(MCICMD_CLOSE);
                 return false;
             };

@@ -318,6 +318,7 @@ Public Class PharUploader
     ''' contents id when the reply contains 登録ＯＫ. Otherwise msg holds the reason.
     ''' </summary>
     Private Function registContents(ByRef msg As String, ByRef contentsid As String) As Boolean
+        Dim fs As IO.FileStream = Nothing
         Try
             Dim fileName As String
             Dim filePath As String
@@ -358,7 +359,7 @@ Public Class PharUploader
             ' ContentLength must equal the prefix bytes plus the file length plus the closing
             ' boundary bytes exactly. Any change to what is written below must keep that sum
             ' right.
-            Dim fs As New IO.FileStream( _
+            fs = New IO.FileStream( _
                 filePath, IO.FileMode.Open, IO.FileAccess.Read)
 
             '送信するサイズを知る
@@ -410,6 +411,8 @@ Public Class PharUploader
             End If
         Catch ex As Exception
             msg = ex.Message
+            If fs IsNot Nothing Then fs.Close()
+            C_Now_Exec_Win_Unload()
             Return False
         End Try
     End Function

@@ -67,6 +67,7 @@ Module PharUploaderCommon
 
         Dim enc As System.Text.Encoding
         Dim rtn As Boolean
+        Dim resp As HttpWebResponse = Nothing
 
         ' response is assigned only on success, and errmsg only on failure. A non-success HTTP
         ' status also arrives here as an exception.
@@ -77,7 +78,7 @@ Module PharUploaderCommon
             Dim req As HttpWebRequest = createRequest(url, postData, proxy, cc)
 
             '応答を受信するためのHttpWebResponseを取得
-            Dim resp As HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
+            resp = DirectCast(req.GetResponse(), HttpWebResponse)
             'HTMLを受信するためのStreamを取得
             Dim resStream As System.IO.Stream = resp.GetResponseStream()
             '指定の文字コードで取得する
@@ -90,6 +91,8 @@ Module PharUploaderCommon
         Catch ex As Exception
             errmsg = ex.Message
             rtn = False
+            ' Closing the response closes its stream and frees the connection.
+            If resp IsNot Nothing Then resp.Close()
         End Try
 
         Return rtn
@@ -148,6 +151,7 @@ Module PharUploaderCommon
     '     cc:Cookie情報
     '     localFilePath:アップロードするファイルのフルパス
     '　　 remoteFileName:アップロードするファイル保存名称(省略可能)
+    '     bnd:postData の境界線用の文字列(省略時は作成する)
     ' OUT response:返却値　errmsg:エラーメッセージ
     ' 戻り値：True 正常終了  False   異常終了
     Public Function getHttpResponseStrMultiForm( _
@@ -163,6 +167,7 @@ Module PharUploaderCommon
        , Optional ByRef frm As System.Windows.Forms.Form = Nothing _
        , Optional ByVal progMsg As String = "アップロード中" _
        , Optional ByVal timeout As Long = C_UPLOADTIMEOUT _
+       , Optional ByVal bnd As String = "" _
        ) As Boolean
 
         Dim success As Boolean = False
@@ -175,11 +180,12 @@ Module PharUploaderCommon
 
         Dim fs As System.IO.FileStream = Nothing
         Dim reqStream As Stream = Nothing
+        Dim resp As HttpWebResponse = Nothing
 
         Try
 
             '境界線用文字列を作成する
-            Dim bnd As String = Environment.TickCount.ToString()
+            If bnd = "" Then bnd = Environment.TickCount.ToString()
 
             '文字コードを指定する
             Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(C_ENCODING)
@@ -195,12 +201,12 @@ Module PharUploaderCommon
             End If
 
 
-            'タイムアウト設定 12時間
-            req.ReadWriteTimeout = C_UPLOADTIMEOUT
+            'タイムアウト設定 省略時 12時間
+            req.ReadWriteTimeout = timeout
             ' Both properties are Integer milliseconds. 43,200,000 fits below Int32.MaxValue.
             ' Timeout covers GetRequestStream and GetResponse, and ReadWriteTimeout covers each
             ' single write and read.
-            req.Timeout = C_UPLOADTIMEOUT
+            req.Timeout = timeout
 
             '送信するファイルのデータを作成
             '名前,ファイル名,Content-Typeを指定
@@ -301,7 +307,7 @@ Module PharUploaderCommon
 
 
             '応答を受信するためのHttpWebResponseを取得
-            Dim resp As HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
+            resp = DirectCast(req.GetResponse(), HttpWebResponse)
             'HTMLを受信するためのStreamを取得
             Dim resStream As System.IO.Stream = resp.GetResponseStream()
             '指定の文字コードで取得する
@@ -324,6 +330,9 @@ Module PharUploaderCommon
             End If
             If Not (reqStream Is Nothing) Then
                 reqStream.Close()
+            End If
+            If Not (resp Is Nothing) Then
+                resp.Close()
             End If
         Finally
             ' The progress window is closed after success, failure and cancel alike. Any error

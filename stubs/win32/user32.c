@@ -3,7 +3,7 @@
  * PSCapt uses. Mono's Control.Handle is an X window id, so HWNDs are X window ids; a WinForms form's
  * Handle is its client window, whose parent is the top-level window holding the title.
  * Sizes follow the Declares: HWND arguments read as 32 bits (Integer or IntPtr), HWND/HDC and
- * "As Long" results pointer-sized, BOOL 32-bit. */
+ * "As Long" results pointer-sized, BOOL 32-bit, SHORT 16-bit. */
 #include <X11/Xlib.h>
 #include <X11/Xatom.h>
 #include <X11/Xutil.h>
@@ -236,14 +236,14 @@ int64_t GetCursorPos(POINT *pt)
 
 /* Mouse buttons (VK_LBUTTON 1, VK_RBUTTON 2, VK_MBUTTON 4): &H8000 while down, bit 0 if pressed
  * since the previous call (seen through XInput2 raw events), as Windows reports them. */
-int64_t GetAsyncKeyState(int32_t vkey)
+int16_t GetAsyncKeyState(int32_t vkey)
 {
     static const int button_of[] = { 0, 1, 3, 0, 2 };
     static const unsigned int mask_of[] = { 0, Button1Mask, Button3Mask, 0, Button2Mask };
     Window r, c;
     int rx, ry, wx, wy, b;
     unsigned int mask = 0;
-    int64_t state = 0;
+    int16_t state = 0;
     if (vkey < 1 || vkey > 4 || !button_of[vkey]) return 0;
     if (!enter()) return 0;
     if (xi_opcode == -1) {      /* from the first call on, button presses are counted */
@@ -310,11 +310,13 @@ void keybd_event(uint8_t vk, uint8_t scan, int32_t flags, int32_t extra)
 
 /* A device context for System.Drawing's Graphics.FromHdc, which (libgdiplus's GdipCreateFromHDC)
  * takes it as a GDI+ graphics of an X drawable: one made by GdipCreateFromXDrawable_linux for
- * the window, copied below 2 GB because the Declare returns the DC As Integer. */
+ * the window, copied below 2 GB because the Declare returns the DC As Integer. It is kept for the
+ * next GetDC of the same window, as a class DC is on Windows. */
+static void *dc;
+static Window dc_win;
+
 intptr_t GetDC(intptr_t hwnd)
 {
-    static void *dc;
-    static Window dc_win;
     typedef int (*create_fn)(Drawable, Display *, void **);
     Window w;
     void *lib, *g = NULL, *low;
@@ -337,6 +339,12 @@ intptr_t GetDC(intptr_t hwnd)
     }
     leave();
     return dc && dc_win == w ? (intptr_t)dc : 0;
+}
+
+/* 1 for the DC GetDC gave for the window (it stays kept), 0 for any other. */
+int64_t ReleaseDC(int32_t hwnd, intptr_t hdc)
+{
+    return dc && hdc == (intptr_t)dc && dc_win == (hwnd ? (Window)(uint32_t)hwnd : root);
 }
 
 /* Clears (rx,ry,cx,cy) in root coordinates on w and every window below it, each sending itself

@@ -44,10 +44,13 @@ public class PSRecMicTests
         Assert.False(PSRecMic.micRecordPause());
         Assert.StartsWith("263:", PSRecMic.getErrMessage());
         Assert.True(PSRecMic.micRecordStart());
-        // A second start reuses the alias, fails, and its clean-up closes the first.
+        // A second start reuses the alias and fails; the first recording goes on and is saved.
         Assert.False(PSRecMic.micRecordStart());
         Assert.StartsWith("289:", PSRecMic.getErrMessage());
         Assert.True(PSRecMic.getErrMessage().Length > 5);
+        string wav = Path.Combine(Path.GetTempPath(), "psrecmic" + Guid.NewGuid().ToString("N") + ".wav");
+        Assert.True(PSRecMic.micRecordStop(wav));
+        File.Delete(wav);
         Assert.False(PSRecMic.micRecordStop(Path.Combine(Path.GetTempPath(), "never.wav")));
         Assert.StartsWith("263:", PSRecMic.getErrMessage());
     }

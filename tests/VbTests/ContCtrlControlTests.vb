@@ -140,6 +140,12 @@ Public Class ContCtrlControlTests
         Dim m As CTxt = Focused(New CTxt With {.Multiline = True})
         m.SelectedText = "a" & vbCrLf & "b" & vbLf & "c"
         Assert.Equal("a" & vbCrLf & "bc", m.Text)
+        ' A multiline digits box passes its CR LF, and the caret stays after the typed digit.
+        Dim d As CTxt = Focused(New CTxt With {.Multiline = True, .InputMode = CTxt.InputModes.数値のみ符号無し整数, .Text = "12" & vbCrLf & "34"})
+        d.SelectionStart = 1
+        Assert.True(Key(d, "5"c))
+        Assert.Equal("152" & vbCrLf & "34", d.Text)
+        Assert.Equal(2, d.SelectionStart)
         ' Before the first focus and after leaving, set text is not filtered.
         Dim u As New CTxt With {.InputMode = CTxt.InputModes.数値のみ符号無し整数, .Text = "1a"}
         Assert.Equal("1a", u.Text)
@@ -313,6 +319,21 @@ Public Class ContCtrlControlTests
             Pump(100)
             Assert.False(bar.Visible)
             Assert.True(Find(Of VScrollBar)(s).Visible)
+            ' The bar's range covers a picture wider than the text under it, and stays valid when
+            ' the content shrinks while scrolled to its end.
+            Dim err As Exception = Nothing
+            Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, e) err = If(err, e.Exception)
+            AddHandler Application.ThreadException, onError
+            s.Scroll = CScrollLabel.ScrollModes.RightToLeft
+            s.TextImagePos = CScrollLabel.TextPos.ImageUnder
+            s.Picture = New Bitmap(300, 10)
+            s.Texts = {"a"}
+            Assert.Equal(300 + s.Width, bar.Maximum)
+            bar.Value = bar.Maximum
+            s.Picture = New Bitmap(20, 10)
+            RemoveHandler Application.ThreadException, onError
+            Assert.Null(err)
+            Assert.InRange(bar.Value, 0, bar.Maximum)
         End Using
     End Sub
 

@@ -492,6 +492,13 @@ Public Class RecordingTests
         Assert.StartsWith("音声ファイル結合処理に失敗しました。", ans.Messages.Last())
         Assert.Equal(before, File.ReadAllBytes(avi))
         Assert.False(File.Exists(P("PSAviWork_talk.avi")))
+        ' A work file left behind stops the merge before it starts: both files stay as they were.
+        File.WriteAllText(P("PSAviWork_talk.avi"), "left behind")
+        ans.Click("Yes").Click("OK")
+        Click("CBtn_Exec_ffmpeg_merge")
+        Assert.StartsWith("録画(AVI)ファイルを作業ファイル", ans.Messages.Last())
+        Assert.Equal(before, File.ReadAllBytes(avi))
+        Assert.Equal("left behind", File.ReadAllText(P("PSAviWork_talk.avi")))
     End Sub
 
 End Class

@@ -78,8 +78,12 @@ Public Class Win32Tests
                                  Assert.True(Press(f, "Return", t3))
                                  Assert.True(Press(f, "Up", t2))
                                  Assert.True(Press(f, "Down", t3))
+                                 ' Up and Down drop no later key: back in the box, a letter goes in.
+                                 FocusOn(f, t2)
+                                 Run("xdotool", "key a")
+                                 Threading.Thread.Sleep(500)
                              End Sub)
-        Assert.Equal("", t2.Text)
+        Assert.Equal("a", t2.Text)
     End Sub
 
     <Fact>
@@ -231,6 +235,14 @@ Public Class Win32Tests
             ' Data bits 0 are refused by the port: the open fails and leaves it closed.
             Assert.Equal(-1, C232C_Open(1, 9600, "N", 0, 0))
             Assert.Equal(-2, C232C_Write(1, 100, "A"))
+            ' ... and free: it opens again. Double-byte text goes out as its Shift_JIS bytes, and a
+            ' read may be longer than 1025 bytes.
+            Assert.Equal(0, C232C_Open(1, 9600, "N", 8, 0))
+            Assert.Equal(4, C232C_Write(4, 100, "あい"))
+            Assert.Equal(4, C232C_Read(4, 100, buf))
+            Assert.Equal("あい", buf)
+            Assert.Equal(1100, C232C_Write(1100, 100, New String("x"c, 1100)))
+            Assert.Equal(1100, C232C_Read(1100, 100, buf))
             Assert.Equal(-1, C232C_Open(0, 9600, "N", 8, 0))
         Finally
             C232C_close()
