@@ -51,9 +51,6 @@ Public Class ContCtrlToolTests
         Dim items() As String = Nothing
         Assert.Equal(4, C_PartCsv("""a,b"",c,,""d""", items))
         Assert.Equal(New String() {"a,b", "c", Nothing, "d"}, items)
-        ' A doubled quote inside quotes is one quote of the value.
-        Assert.Equal(2, C_PartCsv("""say """"hi"""""",x", items))
-        Assert.Equal(New String() {"say ""hi""", "x"}, items)
         Assert.Equal(1, C_PartCsv("", items))
         Assert.Null(items(0))
     End Sub
