@@ -29,8 +29,6 @@ namespace PharCaptMain
         /// </summary>
         static string errMessage = "";
 
-#region POST
-
         // WaveInを使用して、録音する
         // winmm.dllをつかい録音をする。WIN16時代からあるAPIをDLLImportで呼び出して使用する。
 
@@ -53,7 +51,7 @@ namespace PharCaptMain
                 // A failed open leaves no alias of its own, and the alias may be a recording
                 // still running, so nothing is closed here.
                 return false;
-            };
+            }
             // フォーマットの変更
             if (!sendCommand(MCICMD_SET))
             {  
@@ -61,7 +59,7 @@ namespace PharCaptMain
                 // blocked by a half-opened alias.
                 sendCommand(MCICMD_CLOSE);
                 return false;
-            };
+            }
 
             if (!sendCommand(MCICMD_RECORD))
             { 
@@ -92,7 +90,7 @@ namespace PharCaptMain
             {
                 return false;
             }
-                            return true;
+            return true;
         }
 
         public static bool micRecordStop(string filename)
@@ -126,13 +124,13 @@ namespace PharCaptMain
             if (!sendCommand(MCICMD_OPEN))
             {
                 return false;
-            };
+            }
             // フォーマットの変更
             if (!sendCommand(MCICMD_SET))
             {
                 sendCommand(MCICMD_CLOSE);
                 return false;
-            };
+            }
 
             if (!sendCommand(MCICMD_RECORD))
             {
@@ -176,13 +174,11 @@ namespace PharCaptMain
             // the buffer's capacity.
             mciGetErrorString(errNum, sb, ERRMES_LEN);
             // Example: code 263 gives "263:" followed by the system's text for that code.
-            errMessage = (errNum) + ":" + sb.ToString();
+            errMessage = errNum + ":" + sb.ToString();
         }
         public static string getErrMessage()
         {
             return errMessage;
         }
-
-#endregion
     }
 }
