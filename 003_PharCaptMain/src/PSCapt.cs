@@ -1,9 +1,11 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Runtime.InteropServices;   // Dllから関数を利用
+using System.Text;
 using System.Threading;
 
 namespace PharCaptMain
@@ -457,7 +459,7 @@ namespace PharCaptMain
             ff.StartInfo.CreateNoWindow = true;
             ff.StartInfo.RedirectStandardInput = withInput;
             ff.StartInfo.RedirectStandardError = true;
-            System.Text.StringBuilder err = new System.Text.StringBuilder();
+            StringBuilder err = new StringBuilder();
             ff.ErrorDataReceived += (s, e) => { if (e.Data != null) lock (err) err.AppendLine(e.Data); };
             ff.Start();
             ff.BeginErrorReadLine();
@@ -468,8 +470,8 @@ namespace PharCaptMain
             return ff;
         }
 
-        static readonly System.Collections.Generic.Dictionary<Process, System.Text.StringBuilder> ffErrors =
-            new System.Collections.Generic.Dictionary<Process, System.Text.StringBuilder>();
+        static readonly Dictionary<Process, StringBuilder> ffErrors =
+            new Dictionary<Process, StringBuilder>();
 
         // 入力を閉じて終了を待つ。成功ならnull、失敗ならffmpegのエラー出力
         private static string FinishFfmpeg(Process ff)
@@ -485,7 +487,7 @@ namespace PharCaptMain
                 }
             }
             ff.WaitForExit();
-            System.Text.StringBuilder err;
+            StringBuilder err;
             lock (ffErrors)
             {
                 err = ffErrors[ff];
