@@ -1,4 +1,4 @@
-// PSCapt (C2): recording the desktop to AVI through the ffmpeg beside the test assembly,
+// PSCapt: recording the desktop to AVI through the ffmpeg beside the test assembly,
 // its states, its error path and MergeAviWaveFile.
 using System;
 using System.Diagnostics;

@@ -4,7 +4,7 @@ using System.Threading;
 using PharCaptMain;
 using Xunit;
 
-// C1: PSRecMic through the winmm stand-in (stubs/win32).
+// PSRecMic through the winmm stand-in (stubs/win32).
 public class PSRecMicTests
 {
     [Fact]
