@@ -254,7 +254,7 @@ Public Class PharUploader
         ' leaves no course record on the server. The limit is 1024 * 1024 * 1024 = 1,073,741,824
         ' bytes, which still fits in an Integer.
         Dim siz As Long = finfo.Length
-        If siz > (1024 * 1024 * 1024) Then
+        If siz > PharUploaderCommon.UPLOAD_SIZELIMIT Then
             Dim ret9 As Integer = C_MSGBOX("1GBを超えるサイズのファイルはアップロードできません。", "E", 0, MsgBoxStyle.OkOnly)
             Me.Enabled = True
             Exit Sub
@@ -518,7 +518,7 @@ Public Class PharUploader
 
         Try
             ret = PharUploaderCommon.getHttpResponseStrMultiForm(PharUploaderCommon.URL_UPLOAD, _
-                                                                 "", m_proxy, m_Cookie, ret_str, msg, filePath, contentsid & Ext, True, Me, "アップロード中", 43200000)
+                                                                 "", m_proxy, m_Cookie, ret_str, msg, filePath, contentsid & Ext, True, Me, "アップロード中", PharUploaderCommon.C_UPLOADTIMEOUT)
             If ret = False Then
                 Return False
             End If
