@@ -255,7 +255,7 @@ Public Class PharUploader
         ' bytes, which still fits in an Integer.
         Dim siz As Long = finfo.Length
         If siz > PharUploaderCommon.UPLOAD_SIZELIMIT Then
-            Dim ret9 As Integer = C_MSGBOX("1GBを超えるサイズのファイルはアップロードできません。", "E", 0, MsgBoxStyle.OkOnly)
+            C_MSGBOX("1GBを超えるサイズのファイルはアップロードできません。", "E", 0, MsgBoxStyle.OkOnly)
             Me.Enabled = True
             Exit Sub
         End If
