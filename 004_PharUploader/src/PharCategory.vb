@@ -16,7 +16,7 @@ Public Class PharCategory
         Dim strParent As String = ""
         Dim iCnt As Integer
 
-        Dim strOya As String
+        Dim strKo As String
         iCnt = 0
         TreCategory.BeginUpdate()
         ' Entries are read from index 1 to m_CntCategories and must be sorted so that each
@@ -28,10 +28,10 @@ Public Class PharCategory
                 iCnt = iCnt + 1
             End If
 
-            strOya = m_Categories(i).CategoryName
+            strKo = m_Categories(i).CategoryName
             ' The subcategory node's key is the CategoryId, which the selection handlers read back
             ' through Name.
-            TreCategory.Nodes(iCnt - 1).Nodes.Add(m_Categories(i).CategoryId, strOya)
+            TreCategory.Nodes(iCnt - 1).Nodes.Add(m_Categories(i).CategoryId, strKo)
 
             strParent = m_Categories(i).ParentId
         Next
