@@ -251,8 +251,7 @@ Public Class PharUploader
         'ファイルサイズチェック
         Dim finfo As New IO.FileInfo(m_FlvPath)
         ' The size is checked after conversion but before registration, so an oversized file
-        ' leaves no course record on the server. The limit is 1024 * 1024 * 1024 = 1,073,741,824
-        ' bytes, which still fits in an Integer.
+        ' leaves no course record on the server.
         Dim siz As Long = finfo.Length
         If siz > PharUploaderCommon.UPLOAD_SIZELIMIT Then
             C_MSGBOX("1GBを超えるサイズのファイルはアップロードできません。", "E", 0, MsgBoxStyle.OkOnly)
