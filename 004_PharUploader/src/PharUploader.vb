@@ -399,9 +399,9 @@ Public Class PharUploader
             Dim ret As String = sr.ReadToEnd()
             sr.Close()
             C_Now_Exec_Win_Unload()        'win_Visible 用
-            ' The id is taken from the reply as the item at position 2 when split on ":".
-            If (InStr(ret, "登録ＯＫ") > 0) Then
-                contentsid = C_Get_Item_SeparateData(ret, 2, ":")
+            ' The id is taken from the reply as the item at position 2 when split on REGIST_RETURN_DIV.
+            If (InStr(ret, PharUploaderCommon.REGIST_RETURN_OK) > 0) Then
+                contentsid = C_Get_Item_SeparateData(ret, 2, PharUploaderCommon.REGIST_RETURN_DIV)
                 Return True
             Else
                 msg = "登録に失敗しました。" + vbCrLf + ret
@@ -428,7 +428,7 @@ Public Class PharUploader
         reqParameter = "contentsid=" & contentsid
         res = PharUploaderCommon.getHttpResponseStr(urlPath, reqParameter, m_proxy, m_Cookie, resHttpText, msg)
         If res = True Then
-            If (InStr(resHttpText, "DeleteOK") > 0) Then
+            If (InStr(resHttpText, PharUploaderCommon.DELETE_RETURN_OK) > 0) Then
                 Return True
             Else
                 Return False
@@ -523,7 +523,7 @@ Public Class PharUploader
             End If
             ' Success depends only on this marker appearing in the reply. Any other reply text
             ' becomes the error message.
-            If (InStr(ret_str, "アップロードＯＫ") > 0) Then
+            If (InStr(ret_str, PharUploaderCommon.UPLOAD_RETURN_OK) > 0) Then
                 Return True
             Else
                 msg = ret_str
