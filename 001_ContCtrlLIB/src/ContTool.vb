@@ -53,7 +53,6 @@ Public Module ContTool
     '★文字列処理　Strの１番目からLenギ存在する文字をリターンする
 
     Public Function MidBByte(ByVal str As String, ByVal Pos As Integer) As Byte
-        Dim Start As Integer = 1
 
 
         If str = "" Then Return Nothing
@@ -65,7 +64,6 @@ Public Module ContTool
 
     '★文字列処理　Strの１番目からLenギ存在する文字をリターンする
     Public Function MidBChr(ByVal str As String, ByVal Pos As Integer) As Char
-        Dim Start As Integer = 1
         Dim tmpAry As Char()
 
         If str = "" Then Return Nothing
