@@ -19,7 +19,7 @@ Public Module ContTool
     '//FORM関連
     Dim C_activeform As Form  '//元のウインドウ
     Dim C_NowExec As NowWorkingDlgForm '//処理中ダイアログ
-    Dim C_Splash As M_SPLASH '//test 
+    Dim C_Splash As M_SPLASH
 
     Private m_dcb As DCB '//232C通信 dcb
 
