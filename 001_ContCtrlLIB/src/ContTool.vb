@@ -752,15 +752,15 @@ Err_Proc:
 
         On Error GoTo Err_Proc
         Select Case intMode
-            Case 0 '//書込み専用
+            Case FOpenMode.FWriteOnly '//書込み専用
                 FileOpen(intFNo, StrFName, OpenMode.Output)
-            Case 1 '//読込み専用
+            Case FOpenMode.FReadOnly '//読込み専用
                 FileOpen(intFNo, StrFName, OpenMode.Input)
-            Case 2 '//追加
+            Case FOpenMode.FAppend '//追加
                 FileOpen(intFNo, StrFName, OpenMode.Append)
-            Case 3 '//バイナリモード
+            Case FOpenMode.FBinary '//バイナリモード
                 FileOpen(intFNo, StrFName, OpenMode.Binary)
-            Case 4 ' //2010.03.10　ADD CREATES BINARY FILE
+            Case FOpenMode.FCreateBinary ' //2010.03.10　ADD CREATES BINARY FILE
                 FileOpen(intFNo, StrFName, OpenMode.Output)
                 FileClose(intFNo)
                 FileOpen(intFNo, StrFName, OpenMode.Binary)
