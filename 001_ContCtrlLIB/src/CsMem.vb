@@ -417,12 +417,12 @@ L0:
             ' joined, so one string comparison orders by all key columns in turn. With length 3,
             ' "ab" gives "ab " and "abcd" gives "abc". Text past the length is ignored, and
             ' numbers compare as text, so "10" sorts before "9".
-            keys(ii) = Left(CType(Str_MEMTOOL(SCol1 - 1, ii), String) + Space(Scol1Len), Scol1Len)
+            keys(ii) = Left(Str_MEMTOOL(SCol1 - 1, ii) + Space(Scol1Len), Scol1Len)
             If SCol2 > 0 Then
-                keys(ii) = keys(ii) + Left(CType(Str_MEMTOOL(SCol2 - 1, ii), String) + Space(Scol2Len), Scol2Len)
+                keys(ii) = keys(ii) + Left(Str_MEMTOOL(SCol2 - 1, ii) + Space(Scol2Len), Scol2Len)
                 ' The third key column is used only when a second one is given.
                 If SCol3 > 0 Then
-                    keys(ii) = keys(ii) + Left(CType(Str_MEMTOOL(SCol3 - 1, ii), String) + Space(Scol3Len), Scol3Len)
+                    keys(ii) = keys(ii) + Left(Str_MEMTOOL(SCol3 - 1, ii) + Space(Scol3Len), Scol3Len)
                 End If
             End If
             ' ndx starts as 0..n-1 and is swapped together with keys, so afterwards ndx(ii) is the
@@ -433,9 +433,9 @@ L0:
         If SMode1 = True Then
             ' SMode1 sets the direction for the whole combined key. Quicksort does not keep the
             ' order of rows with equal keys.
-            Call QSort(keys, ndx, 0, CType(Int_MEMROW - 1, Integer))
+            Call QSort(keys, ndx, 0, Int_MEMROW - 1)
         Else
-            Call QSortD(keys, ndx, 0, CType(Int_MEMROW - 1, Integer))
+            Call QSortD(keys, ndx, 0, Int_MEMROW - 1)
         End If
 
         '-- 実データをソート
