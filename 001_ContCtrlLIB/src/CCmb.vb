@@ -314,7 +314,7 @@ Public Class CTextColumn : Inherits DataGridViewColumn
         Set(ByVal value As DataGridViewCell)
 
             ' セルの種類のチェックを行います。 
-            If (value IsNot Nothing) AndAlso (Not GetType(CTextCell).IsAssignableFrom(value.[GetType]())) Then
+            If (value IsNot Nothing) AndAlso (Not GetType(CTextCell).IsAssignableFrom(value.GetType())) Then
                 ' Accepts Nothing, or a CTextCell or a cell of a type derived from it; anything else
                 ' throws.
                 Throw New InvalidCastException("Must be a CTextCell")
