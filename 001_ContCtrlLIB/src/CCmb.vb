@@ -92,8 +92,8 @@ Public Class CCmb
     ''' year N with the defaults, items run from 1970 to N+4 and the text is N-1.
     ''' </summary>
     Public Sub NendoListMake(ByVal boo_Space As Boolean, Optional ByVal start_nen As Int16 = 1970, Optional ByVal end_now_plus_nen As Int16 = 5)
-        Dim end_nen As Int16
-        Dim tuki As String
+        Dim nen As Int16
+        Dim now_nen_str As String
         ' A negative look-ahead is treated as 0, so the list ends at the current fiscal year.
         If end_now_plus_nen < 0 Then
             end_now_plus_nen = 0
@@ -109,7 +109,7 @@ Public Class CCmb
         If now_tuki <= 3 Then
             now_nen = now_nen - 1
         End If
-        tuki = CStr(now_nen)
+        now_nen_str = CStr(now_nen)
         ' The optional blank first entry lets the user pick no year.
         If boo_Space = True Then
             Me.Items.Add("")
@@ -121,11 +121,11 @@ Public Class CCmb
         Else
             sta_nen = start_nen
         End If
-        For end_nen = sta_nen To now_nen + end_now_plus_nen
-            Me.Items.Add(CStr(end_nen))
+        For nen = sta_nen To now_nen + end_now_plus_nen
+            Me.Items.Add(CStr(nen))
         Next
         ' Text is set to the current fiscal year, which is always among the items.
-        Me.Text = tuki
+        Me.Text = now_nen_str
     End Sub
 End Class
 
