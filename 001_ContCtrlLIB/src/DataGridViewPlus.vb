@@ -61,13 +61,13 @@ Public Class DataGridViewPlus
             Dim cc As Integer
             ' Stays True until a non-empty line is seen. After that, an empty last line left by a
             ' trailing line break is not pasted.
-            Dim hadRows As Boolean = True
+            Dim allEmpty As Boolean = True
             For r = 0 To rows.GetLength(0) - 1
-                If r >= rows.GetLength(0) - 1 And "".Equals(rows(r)) And Not hadRows Then
+                If r >= rows.GetLength(0) - 1 And "".Equals(rows(r)) And Not allEmpty Then
                     Exit For
                 End If
                 If Not "".Equals(rows(r)) Then
-                    hadRows = False
+                    allEmpty = False
                 End If
 
                 'TAB単位でコピー先の項目に貼り付け
