@@ -324,24 +324,24 @@ Public Class CScrollLabel
             Dim fb As New SolidBrush(Me.ForeColor)
             ' The dark brush is each channel minus 128, floored at 0. For example, ForeColor
             ' (200,100,50) gives (72,0,0).
-            Dim b As Integer = Me.ForeColor.R - 128
+            Dim r As Integer = Me.ForeColor.R - 128
             Dim g As Integer = Me.ForeColor.G - 128
-            Dim r As Integer = Me.ForeColor.B - 128
-            If b < 0 Then b = 0
-            If g < 0 Then g = 0
+            Dim b As Integer = Me.ForeColor.B - 128
             If r < 0 Then r = 0
+            If g < 0 Then g = 0
+            If b < 0 Then b = 0
             ' RGB receives the red-derived value first, so channel order is kept. FromWin32 turns
             ' the packed value back into a Color.
-            Dim fcon As New SolidBrush(ColorTranslator.FromWin32(RGB(b, g, r)))
+            Dim fcon As New SolidBrush(ColorTranslator.FromWin32(RGB(r, g, b)))
             ' The light brush is each channel plus 64, capped at 255. For example, (200,100,50)
             ' gives (255,164,114).
-            b = Me.ForeColor.R + 64
+            r = Me.ForeColor.R + 64
             g = Me.ForeColor.G + 64
-            r = Me.ForeColor.B + 64
-            If b > 255 Then b = 255
-            If g > 255 Then g = 255
+            b = Me.ForeColor.B + 64
             If r > 255 Then r = 255
-            Dim fconv As New SolidBrush(ColorTranslator.FromWin32(RGB(b, g, r)))
+            If g > 255 Then g = 255
+            If b > 255 Then b = 255
+            Dim fconv As New SolidBrush(ColorTranslator.FromWin32(RGB(r, g, b)))
             ' Decorated styles draw offset copies one pixel apart, so fi widens each line by 2 and
             ' adds 2 to each row in the height.
             Dim fi As Integer
