@@ -138,7 +138,7 @@ Public Class PHARDISPMAIN
         Dim f_num As Integer
         Dim capt_stat As Integer
         Dim disp_capt_time As Integer = 0
-        Dim base_rec_time As Integer
+        Dim base_rec_top As Integer
         Dim base_rec_left As Integer
         Dim ppt_result As Integer
 
@@ -421,7 +421,7 @@ Public Class PHARDISPMAIN
         End If
 
         '選択ウインドウを記録して消す為待避
-        base_rec_time = Top
+        base_rec_top = Top
         base_rec_left = Left
         ' Top and Left are saved first. Every exit after this point restores them and makes the
         ' form visible again.
@@ -457,7 +457,7 @@ Public Class PHARDISPMAIN
                                  "PowerPointがインストールされているか確認してください。"
                 GC.Collect()
                 ppt_result = -1
-                Top = base_rec_time
+                Top = base_rec_top
                 Left = base_rec_left
                 Visible = True
                 GoTo PptCaptureBot
@@ -489,7 +489,7 @@ Public Class PHARDISPMAIN
                 End Try
                 GC.Collect()
                 ppt_result = -1
-                Top = base_rec_time
+                Top = base_rec_top
                 Left = base_rec_left
                 Visible = True
                 GoTo PptCaptureBot
@@ -539,7 +539,7 @@ Public Class PHARDISPMAIN
                 defWnd = PPT_Application.SlideShowWindows(1).View.Slide.Application.HWND
                 If C_PHAR_STUDIO_MSGBOX(Me, CInt(work_long), defWnd, 0) = vbYes Then
                 Else
-                    Top = base_rec_time
+                    Top = base_rec_top
                     Left = base_rec_left
                     Visible = True
                     GoTo PptsyuCloseProc
@@ -839,7 +839,7 @@ PptsyuCloseProc:
         If ppt_result <> 2 Then
             WindowState = FormWindowState.Minimized
         End If
-        Top = base_rec_time
+        Top = base_rec_top
         Left = base_rec_left
         Visible = True
         If ppt_result <> 2 Then
