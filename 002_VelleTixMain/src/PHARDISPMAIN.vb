@@ -145,9 +145,9 @@ Public Class PHARDISPMAIN
         Dim PptFileName As String
         Dim AviFileName As String
         Dim WavFileName As String
-        Dim ThumbFileName As String
-        Dim ThumbFileBody As String
-        Dim ThumbFileDir As String
+        Dim AviFileTitle As String
+        Dim AviFileBody As String
+        Dim AviFileDir As String
         Dim JpgFileName As String
         Dim JpgFilePath As String
 
@@ -215,22 +215,22 @@ Public Class PHARDISPMAIN
         AviFileName = Trim(CTxt_File_Output.Text)
 
         Try
-            ThumbFileDir = System.IO.Path.GetDirectoryName(AviFileName)
+            AviFileDir = System.IO.Path.GetDirectoryName(AviFileName)
             ' In VB, comparing to Nothing is also true for "". A bare name such as "movie.avi"
             ' therefore gives "" from both calls and is rejected just below. Invalid path
             ' characters make GetDirectoryName throw, which also yields "".
-            If ThumbFileDir = Nothing Then
-                ThumbFileDir = System.IO.Path.GetPathRoot(AviFileName)
+            If AviFileDir = Nothing Then
+                AviFileDir = System.IO.Path.GetPathRoot(AviFileName)
             End If
         Catch
-            ThumbFileDir = ""
+            AviFileDir = ""
         End Try
-        ThumbFileName = System.IO.Path.GetFileName(AviFileName)
-        ThumbFileBody = C_Get_ItemBefore(ThumbFileName, ".")
+        AviFileTitle = System.IO.Path.GetFileName(AviFileName)
+        AviFileBody = C_Get_ItemBefore(AviFileTitle, ".")
 
         work_longstr = System.IO.Path.GetExtension(AviFileName)
 
-        If ThumbFileDir = "" Then
+        If AviFileDir = "" Then
             C_MSGBOX("録画(AVI)ファイル名の格納フォルダ指定は省略出来ません。", "E", 0, MsgBoxStyle.OkOnly)
             If Exec_mode = 2 Then
                 '自動録画でない場合
@@ -240,7 +240,7 @@ Public Class PHARDISPMAIN
             End If
             GoTo PptCaptureBot
         End If
-        If ThumbFileDir <> "" = True And Not (C_FolderExists(ThumbFileDir)) Then
+        If AviFileDir <> "" = True And Not (C_FolderExists(AviFileDir)) Then
             C_MSGBOX("録画(AVI)ファイルの格納フォルダが存在しません。", "E", 0, MsgBoxStyle.OkOnly)
             If Exec_mode = 2 Then
                 '自動録画でない場合
@@ -250,7 +250,7 @@ Public Class PHARDISPMAIN
             End If
             GoTo PptCaptureBot
         End If
-        If ThumbFileName = "" Then
+        If AviFileTitle = "" Then
             C_MSGBOX("出力録画(AVI)ファイル名を指定してください。", "E", 0, MsgBoxStyle.OkOnly)
             If Exec_mode = 2 Then
                 '自動録画でない場合
@@ -273,14 +273,14 @@ Public Class PHARDISPMAIN
                 GoTo PptCaptureBot
             Else
                 ' Any answer other than No rewrites the output name with a .avi extension and
-                ' writes it back to the text box. The WAV and JPG names below reuse ThumbFileBody.
+                ' writes it back to the text box. The WAV and JPG names below reuse AviFileBody.
                 work_longstr = ".avi"
-                ThumbFileName = ThumbFileBody & work_longstr
-                AviFileName = ThumbFileDir & "\" & ThumbFileName
-                If Mid(ThumbFileDir, 1, Len(ThumbFileDir)) <> "\" Then
-                    AviFileName = ThumbFileDir & "\" & ThumbFileName
+                AviFileTitle = AviFileBody & work_longstr
+                AviFileName = AviFileDir & "\" & AviFileTitle
+                If Mid(AviFileDir, 1, Len(AviFileDir)) <> "\" Then
+                    AviFileName = AviFileDir & "\" & AviFileTitle
                 Else
-                    AviFileName = ThumbFileDir & ThumbFileName
+                    AviFileName = AviFileDir & AviFileTitle
                 End If
                 CTxt_File_Output.Text = AviFileName
             End If
@@ -313,14 +313,14 @@ Public Class PHARDISPMAIN
         End If
 
         '音声ファイル名を指定
-        WavFileName = ThumbFileBody & ".wav"
+        WavFileName = AviFileBody & ".wav"
 
-        If Mid(ThumbFileDir, 1, Len(ThumbFileDir)) <> "\" Then
+        If Mid(AviFileDir, 1, Len(AviFileDir)) <> "\" Then
             '最後の文字が\ではない時に\を付加して追加
-            work_longstr = ThumbFileDir & "\" & WavFileName
+            work_longstr = AviFileDir & "\" & WavFileName
         Else
             '最後の文字が\の時に追加
-            work_longstr = ThumbFileDir & WavFileName
+            work_longstr = AviFileDir & WavFileName
         End If
 
         ' The capture writes a WAV with the AVI's base name beside it. Manual mode asks before
@@ -352,14 +352,14 @@ Public Class PHARDISPMAIN
         End If
 
         '画像(JPG)ファイルの削除
-        JpgFileName = ThumbFileBody & ".jpg"
+        JpgFileName = AviFileBody & ".jpg"
 
-        If Mid(ThumbFileDir, 1, Len(ThumbFileDir)) <> "\" Then
+        If Mid(AviFileDir, 1, Len(AviFileDir)) <> "\" Then
             '最後の文字が\ではない時に\を付加して追加
-            JpgFilePath = ThumbFileDir & "\" & JpgFileName
+            JpgFilePath = AviFileDir & "\" & JpgFileName
         Else
             '最後の文字が\の時に追加
-            JpgFilePath = ThumbFileDir & JpgFileName
+            JpgFilePath = AviFileDir & JpgFileName
         End If
 
         If C_FileCheck(JpgFilePath) Then
@@ -431,10 +431,10 @@ Public Class PHARDISPMAIN
             Visible = True
             GoTo PptCaptureBot
         Else
-            ' SC_CaptMain receives only bare file names (ThumbFileName, WavFileName, JpgFileName),
+            ' SC_CaptMain receives only bare file names (AviFileTitle, WavFileName, JpgFileName),
             ' not full paths. They resolve against the current directory set here, which must stay
             ' the output folder until the capture starts.
-            ChDir(ThumbFileDir)
+            ChDir(AviFileDir)
 
             ' Capture settings are saved only once the user has confirmed the check dialog.
             SaveSetting(CREG_APPNAME, CREG_S_RECSETTING, CREG_CAPTMODE_QUALITY, Capt_Quality.ToString)
@@ -581,7 +581,7 @@ Public Class PHARDISPMAIN
             End Try
 
             '録画中
-            capt_stat = PharCaptMain.PSCapt.SC_CaptMain(ThumbFileName, _
+            capt_stat = PharCaptMain.PSCapt.SC_CaptMain(AviFileTitle, _
                                                         WavFileName, _
                                                         JpgFileName, _
                                                         work_long, _
