@@ -535,9 +535,9 @@ Public Class PHARDISPMAIN
 
             ' Cancelling the selector closes PowerPoint and returns 2 with no message.
             If PPTWindow_mode = 2 Then
-                Dim defWnd As Integer
-                defWnd = PPT_Application.SlideShowWindows(1).View.Slide.Application.HWND
-                If C_PHAR_STUDIO_MSGBOX(Me, CInt(work_long), defWnd, 0) = vbYes Then
+                Dim pptWnd As Integer
+                pptWnd = PPT_Application.SlideShowWindows(1).View.Slide.Application.HWND
+                If C_PHAR_STUDIO_MSGBOX(Me, CInt(work_long), pptWnd, 0) = vbYes Then
                 Else
                     Top = base_rec_top
                     Left = base_rec_left
