@@ -1569,57 +1569,57 @@ aviToFlvConvertMes2:
     ''' it. An empty AVI name passes an empty thumbnail path.
     ''' </summary>
     Private Sub Manaraku_Go_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Manaraku_Go.Click
-        Dim fgn_Dirpath As String
-        Dim fgn_FileName As String
-        Dim fgn_body As String
-        Dim fgn_Ext As String
-        Dim fgn_name As String
+        Dim jpg_FilePath As String
+        Dim flv_FileName As String
+        Dim jpg_body As String
+        Dim flv_Ext As String
+        Dim flv_body As String
 
-        Dim youbi_Dirpath As String
-        Dim youbi_FileName As String
-        Dim youbi_body As String
-        Dim youbi_Ext As String
+        Dim avi_Dirpath As String
+        Dim avi_FileName As String
+        Dim file_body As String
+        Dim avi_Ext As String
 
 
         Dim fhof As PharUploader.PharUploader
         fhof = New PharUploader.PharUploader
 
-        youbi_FileName = Trim(CTxt_File_Output.Text)
+        avi_FileName = Trim(CTxt_File_Output.Text)
         Try
-            youbi_Dirpath = System.IO.Path.GetDirectoryName(youbi_FileName)
-            If youbi_Dirpath = Nothing Then
-                youbi_Dirpath = System.IO.Path.GetPathRoot(youbi_FileName)
+            avi_Dirpath = System.IO.Path.GetDirectoryName(avi_FileName)
+            If avi_Dirpath = Nothing Then
+                avi_Dirpath = System.IO.Path.GetPathRoot(avi_FileName)
             End If
         Catch
-            youbi_Dirpath = ""
+            avi_Dirpath = ""
         End Try
-        If youbi_FileName <> "" Then
-            youbi_body = System.IO.Path.GetFileName(youbi_FileName)
-            fgn_body = C_Get_ItemBefore(youbi_body, ".")
-            youbi_Ext = System.IO.Path.GetExtension(youbi_FileName)
-            If fgn_body <> "" Then
-                fgn_body = fgn_body & ".jpg"
-                If Mid(youbi_Dirpath, 1, Len(youbi_Dirpath)) <> "\" Then
-                    fgn_Dirpath = youbi_Dirpath & "\" & fgn_body
+        If avi_FileName <> "" Then
+            file_body = System.IO.Path.GetFileName(avi_FileName)
+            jpg_body = C_Get_ItemBefore(file_body, ".")
+            avi_Ext = System.IO.Path.GetExtension(avi_FileName)
+            If jpg_body <> "" Then
+                jpg_body = jpg_body & ".jpg"
+                If Mid(avi_Dirpath, 1, Len(avi_Dirpath)) <> "\" Then
+                    jpg_FilePath = avi_Dirpath & "\" & jpg_body
                 Else
-                    fgn_Dirpath = youbi_Dirpath & fgn_body
+                    jpg_FilePath = avi_Dirpath & jpg_body
                 End If
             Else
-                fgn_Dirpath = ""
+                jpg_FilePath = ""
             End If
         Else
-            fgn_Dirpath = ""
+            jpg_FilePath = ""
         End If
 
-        fgn_FileName = Trim(CTxt_FLVFile_Output.Text)
-        youbi_body = System.IO.Path.GetFileName(fgn_FileName)
-        fgn_name = C_Get_ItemBefore(youbi_body, ".")
-        fgn_Ext = System.IO.Path.GetExtension(fgn_FileName)
+        flv_FileName = Trim(CTxt_FLVFile_Output.Text)
+        file_body = System.IO.Path.GetFileName(flv_FileName)
+        flv_body = C_Get_ItemBefore(file_body, ".")
+        flv_Ext = System.IO.Path.GetExtension(flv_FileName)
 
         ' The main form stays hidden while the uploader dialog is open.
         Me.Visible = False
 
-        fhof.setPath(fgn_Dirpath, youbi_FileName, fgn_FileName)
+        fhof.setPath(jpg_FilePath, avi_FileName, flv_FileName)
         fhof.ShowDialog(Me)
         Me.Visible = True
 
