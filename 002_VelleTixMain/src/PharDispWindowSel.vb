@@ -320,12 +320,10 @@ Public Class PharDispWindowSel
     Public Function GetWindow_Title(ByVal Selecthwnd As Integer) As String
         Dim s As String
         Dim rc As Long
-        Dim wh As Long
         Dim mw As Long
         mw = 255
         s = Space(mw)
-        wh = Selecthwnd
-        rc = GetWindowText(wh, s, mw)
+        rc = GetWindowText(Selecthwnd, s, mw)
         GetWindow_Title = Trim(s)
     End Function
 
