@@ -10,21 +10,21 @@ Imports System.IO
 ''' merging and the hand-off to the uploader.
 ''' </summary>
 Public Class PHARDISPMAIN
-    Private Const SRCCOPY As Integer = 13369376
-    Private Const SRCPAINT As Integer = 15597702
-    Private Const SRCAND As Integer = 8913094
-    Private Const SRCINVERT As Integer = 6684742
-    Private Const SRCERASE As Integer = 4457256
-    Private Const NOTSRCCOPY As Integer = 3342344
-    Private Const NOTSRCERASE As Integer = 1114278
-    Private Const MERGECOPY As Integer = 12583114
-    Private Const MERGEPAINT As Integer = 12255782
-    Private Const PATCOPY As Integer = 15728673
-    Private Const PATPAINT As Integer = 16452105
-    Private Const PATINVERT As Integer = 5898313
-    Private Const DSTINVERT As Integer = 5570569
-    Private Const BLACKNESS As Integer = 66
-    Private Const WHITENESS As Integer = 16711778
+    Private Const SRCCOPY As Integer = &HCC0020
+    Private Const SRCPAINT As Integer = &HEE0086
+    Private Const SRCAND As Integer = &H8800C6
+    Private Const SRCINVERT As Integer = &H660046
+    Private Const SRCERASE As Integer = &H440328
+    Private Const NOTSRCCOPY As Integer = &H330008
+    Private Const NOTSRCERASE As Integer = &H1100A6
+    Private Const MERGECOPY As Integer = &HC000CA
+    Private Const MERGEPAINT As Integer = &HBB0226
+    Private Const PATCOPY As Integer = &HF00021
+    Private Const PATPAINT As Integer = &HFB0A09
+    Private Const PATINVERT As Integer = &H5A0049
+    Private Const DSTINVERT As Integer = &H550009
+    Private Const BLACKNESS As Integer = &H42
+    Private Const WHITENESS As Integer = &HFF0062
 
     Private Const MOUSE_LEFT As Integer = 1
     Private Const MOUSE_RIGHT As Integer = 2
