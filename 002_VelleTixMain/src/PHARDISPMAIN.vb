@@ -171,7 +171,8 @@ Public Class PHARDISPMAIN
         rc = New RECT()
 
         ' 2 is the "nothing happened" result, and every caller's Case 2 does nothing. Validation
-        ' failures leave it unchanged.
+        ' failures leave it unchanged, except in auto mode, where a WAV or JPG that can't be
+        ' deleted or an AVI that can't be created gives -1.
         ppt_result = 2
 
         ExecRecFlg = False
