@@ -330,8 +330,7 @@ Public Class CScrollLabel
             If r < 0 Then r = 0
             If g < 0 Then g = 0
             If b < 0 Then b = 0
-            ' RGB receives the red-derived value first, so channel order is kept. FromWin32 turns
-            ' the packed value back into a Color.
+            ' FromWin32 turns the packed value back into a Color.
             Dim fcon As New SolidBrush(ColorTranslator.FromWin32(RGB(r, g, b)))
             ' The light brush is each channel plus 64, capped at 255. For example, (200,100,50)
             ' gives (255,164,114).
