@@ -406,7 +406,6 @@ ErrProc:
     End Function
 
 
-    'MSGBOXLISTTEST
     Public Function C_LIST_MSGBOX(ByVal MsgConst As String, ByVal MsgTitle As String, ByVal lists As Collection, ByVal owner As Form, Optional ByVal dispmode As Integer = 0) As MsgBoxResult
         Dim listbox As ListMsgBox
 
