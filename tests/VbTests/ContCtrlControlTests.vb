@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports ContCtrlLIB
 Imports ContCtrlLIB.ContTool
 
-''' <summary>001_ContCtrlLIB controls and dialogs (L1, L2, L4-L11, L19). Focus moves through keybd_event
-''' (L1/L2/L5) and grid edits and pastes by real keys (L3/L4) are Win32Tests' part.</summary>
+''' <summary>ContCtrlLIB's controls and dialogs. Focus moves through keybd_event and grid edits and pastes
+''' by real keys are Win32Tests' part.</summary>
 Public Class ContCtrlControlTests
     Implements IDisposable
 
@@ -66,7 +66,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L1_CTxt_FiltersFormatsAndColours()
+    Public Sub CTxt_FiltersFormatsAndColours()
         Dim t As New CTxt With {.InputMode = CTxt.InputModes.数値のみ符号あり, .FormatValueType = CTxt.FormatValueTypes.数値,
             .LostFocusFormat = "#,##0.0", .SetFocusBackColor = Color.Yellow, .SetFocusForeColor = Color.Red,
             .BackColor = Color.White, .ForeColor = Color.Black, .SelectedTextFlg = True, .Text = "1,234.5"}
@@ -85,7 +85,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L1_CTxt_TypedKeysPerMode()
+    Public Sub CTxt_TypedKeysPerMode()
         Dim cases As New Dictionary(Of CTxt.InputModes, String()) From {
             {CTxt.InputModes.すべて, {"aZ9-!", ""}},
             {CTxt.InputModes.数値のみ符号無し整数, {"0189", "-.+a"}},
@@ -116,7 +116,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L1_CTxt_PastedTextPerMode()
+    Public Sub CTxt_PastedTextPerMode()
         Dim cases As New List(Of Tuple(Of CTxt.InputModes, String, String)) From {
             Tuple.Create(CTxt.InputModes.すべて, "a" & vbTab & "b" & vbCrLf & "c" & vbLf, "abc"),
             Tuple.Create(CTxt.InputModes.数値のみ符号無し整数, "1a2-3", "123"),
@@ -155,7 +155,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L1_CTxt_ShiftJisByteLimits()
+    Public Sub CTxt_ShiftJisByteLimits()
         Dim t As CTxt = Focused(New CTxt With {.LostFocusMaxByte = 5})
         Assert.True(Key(t, "あ"c))
         Assert.True(Key(t, "い"c))
@@ -179,7 +179,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L1_CTxt_FocusAndLeaveFormats()
+    Public Sub CTxt_FocusAndLeaveFormats()
         Dim t As New CTxt With {.FormatValueType = CTxt.FormatValueTypes.数値, .LostFocusFormat = "#,##0.00", .Text = "-1,234.5"}
         Assert.Equal("-1234.5", Focused(t).Text)
         Assert.Equal(7, t.SelectionStart)
@@ -197,7 +197,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L2_CCmb_NendoListMake_AprilBoundary()
+    Public Sub CCmb_NendoListMake_AprilBoundary()
         Dim c As New CCmb
         AtClock(#3/31/2027 11:00:00 PM#, Sub() c.NendoListMake(True, 2024, 1))
         Assert.Equal(New String() {"", "2024", "2025", "2026", "2027"}, c.Items.Cast(Of String)().ToArray())
@@ -234,7 +234,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L4_DataGridViewPlus_PasteIntoReadOnlyAndPastTheEdge()
+    Public Sub DataGridViewPlus_PasteIntoReadOnlyAndPastTheEdge()
         Using f As New Form
             Dim g As DataGridViewPlus = Grid(f, 2, False)
             g.Columns(1).ReadOnly = True
@@ -254,7 +254,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L5_CButton_FrameBlinkAndClick()
+    Public Sub CButton_FrameBlinkAndClick()
         Using f As New Form
             Dim b As New CButton With {.Size = New Size(100, 40), .ColorLabelSize = 5, .LabelBackColor = Color.Blue,
                 .LabelBlinkColor = Color.FromArgb(200, 100, 50), .LabelBlinkInterval = 10, .Text = "押す"}
@@ -287,7 +287,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L6_CScrollLabel_ScrollDragBarsAndOneLoopEnd()
+    Public Sub CScrollLabel_ScrollDragBarsAndOneLoopEnd()
         Using f As New Form
             Dim s As New CScrollLabel With {.Size = New Size(200, 40)}
             s.Texts = {"スクロール", "two"}
@@ -338,7 +338,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L7_CVerDisp_HiddenPictureAfterThreeDoubleClicks()
+    Public Sub CVerDisp_HiddenPictureAfterThreeDoubleClicks()
         Using f As New Form
             Dim pic As New Bitmap(50, 20), hid As New Bitmap(80, 30)
             Dim v As New CVerDisp With {.Picture = pic, .HidePicture = hid, .Interval = 5}
@@ -374,7 +374,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L8_ListMsgBox_AnswerInBothModes()
+    Public Sub ListMsgBox_AnswerInBothModes()
         Dim items As New Collection From {"一行目", "two"}
         Dim shown As New List(Of String)
         Using owner As New Form, ans As New DialogAnswerer
@@ -393,7 +393,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L9_MsgBoxKinds()
+    Public Sub MsgBoxKinds()
         Dim titles As New List(Of String)
         Using ans As New DialogAnswerer
             For Each b As String In {"OK", "Yes", "No", "OK", "Cancel", "Yes"}
@@ -415,7 +415,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L10_ProgressDialog_DisablesFormsAndReportsCancel()
+    Public Sub ProgressDialog_DisablesFormsAndReportsCancel()
         Using own As New Form, off As New Form With {.Enabled = False}, ans As New DialogAnswerer
             own.Show()
             C_Forms.Add(own)
@@ -456,7 +456,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L11_Splash()
+    Public Sub Splash_ShowAndUnload()
         C_Splash_Show(New Bitmap(60, 40))
         Dim splash As M_SPLASH = Application.OpenForms.OfType(Of M_SPLASH)().Single()
         Assert.True(splash.Visible)
@@ -466,7 +466,7 @@ Public Class ContCtrlControlTests
     End Sub
 
     <Fact>
-    Public Sub L19_FormsCollection()
+    Public Sub FormsCollection_AddInsertRemove()
         Dim fc As New FormsCollection
         Using a As New Form, b As New Form, c As New Form
             Assert.Equal(0, fc.Add(a))

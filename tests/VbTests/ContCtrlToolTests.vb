@@ -2,7 +2,7 @@ Imports System.Text
 Imports ContCtrlLIB
 Imports ContCtrlLIB.ContTool
 
-''' <summary>001_ContCtrlLIB helpers: strings (L12), DES (L13), streams (L14), files (L15), CsMem (L18).</summary>
+''' <summary>ContCtrlLIB's helpers: strings, DES, streams, files, CsMem.</summary>
 Public Class ContCtrlToolTests
     Implements IDisposable
 
@@ -27,7 +27,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L12_StringHelpers()
+    Public Sub StringHelpers()
         Assert.Equal(6, LenB("aあいb"))
         Assert.Equal(&H82, MidBByte("aあ", 2))
         Assert.Equal("b"c, MidBChr("aあb", 4))
@@ -39,7 +39,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L12_MidB_CutThroughDoubleByteCharDropsTheHalf()
+    Public Sub MidB_CutThroughDoubleByteCharDropsTheHalf()
         Assert.Equal("あい", MidB("aあいb", 2, 4))
         Assert.Equal("a", MidB("aあいb", 1, 2))
         Assert.Equal("aあ", MidB("aあいb", 1, 4))
@@ -47,7 +47,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L12_PartCsv_QuotedCommas()
+    Public Sub PartCsv_QuotedCommas()
         Dim items() As String = Nothing
         Assert.Equal(4, C_PartCsv("""a,b"",c,,""d""", items))
         Assert.Equal(New String() {"a,b", "c", Nothing, "d"}, items)
@@ -56,7 +56,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L12_GetItemSeparateDataAndCount()
+    Public Sub GetItemSeparateDataAndCount()
         Assert.Equal("10", C_Get_Item_SeparateData("10:20:30", 1, ":"))
         Assert.Equal("20", C_Get_Item_SeparateData("10:20:30", 2, ":"))
         Assert.Equal("30", C_Get_Item_SeparateData("10:20:30", 3, ":"))
@@ -70,7 +70,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L12_Kirisute()
+    Public Sub Kirisute()
         Assert.Equal("12", C_Kirisute(12.3456, 1))
         Assert.Equal("12.3", C_Kirisute(12.3456, 2))
         Assert.Equal("12.34", C_Kirisute(12.3456, 3))
@@ -79,7 +79,7 @@ Public Class ContCtrlToolTests
         Assert.Equal("12.3456", C_Kirisute(12.3456, 7))
     End Sub
     <Fact>
-    Public Sub L13_DesPairRoundTripAndWrongKey()
+    Public Sub DesPairRoundTripAndWrongKey()
         Dim enc As String = C_Text_To_Angou("秘密 pass123")
         Assert.NotEqual("秘密 pass123", enc)
         Assert.Equal(enc, C_Text_To_Angou("秘密 pass123", "contctrl"))
@@ -94,7 +94,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L14_TextStreams()
+    Public Sub TextStreams()
         Dim sjis As Encoding = Encoding.GetEncoding("Shift_JIS")
         Dim w As StreamWriter = Nothing
         Assert.Equal(0, FStrimeWriteOpen(P("s.txt"), False, sjis, w))
@@ -117,7 +117,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L14_NumberedFile_FOpenFGetFEOF()
+    Public Sub NumberedFile_FOpenFGetFEOF()
         File.WriteAllText(P("n.txt"), "1,""a b""" & vbCrLf & "xyz" & vbCrLf)
         Dim n As Integer = FOpen(P("n.txt"), FOpenMode.FReadOnly)
         Assert.True(n > 0)
@@ -150,7 +150,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L14_CobDataWriteLineBytes()
+    Public Sub CobDataWriteLineBytes()
         Dim fs As FileStream = Nothing
         Assert.Equal(0, FStrimeWriteBinaryOpen(P("c.dat"), fs))
         Assert.Equal(0, FStrimeCOBDATAWriteBOM(fs))
@@ -162,7 +162,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L15_FilesAndFolders()
+    Public Sub FilesAndFolders()
         Dim sub1 As String = P("sub")
         Assert.True(C_FolderCreate(sub1))
         Assert.True(C_FolderExists(sub1))
@@ -192,7 +192,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L15_FileRenameDeleteCopyFailures()
+    Public Sub FileRenameDeleteCopyFailures()
         File.WriteAllText(P("a.txt"), "a")
         File.WriteAllText(P("b.txt"), "b")
         Assert.False(C_FileRename(P("none.txt"), P("x.txt")))
@@ -212,7 +212,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L15_FindFirst()
+    Public Sub FindFirst()
         File.WriteAllText(P("a.txt"), "")
         File.WriteAllText(P("b.txt"), "")
         File.WriteAllText(P("c.log"), "")
@@ -241,7 +241,7 @@ Public Class ContCtrlToolTests
     End Function
 
     <Fact>
-    Public Sub L18_CsMemTable()
+    Public Sub CsMemTable()
         Dim m As New CsMem
         Assert.Equal(0, m.MInit(2, 4))
         Assert.Equal(0, m.MSet_Int(1, 1, 42))
@@ -266,7 +266,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L18_CsMemBounds()
+    Public Sub CsMemBounds()
         Dim m As New CsMem
         Assert.Equal(-1, m.MInit(1, 0))
         Assert.Equal(-2, m.MInit(0, 1))
@@ -289,7 +289,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L18_CsMemSearches()
+    Public Sub CsMemSearches()
         Dim m As CsMem = Table({New String() {"abc", "Xyz", ""}, New String() {"ABC", "q", "xyz"}})
         Assert.Equal(2, m.MSearch_Row(1, "ABC"))
         Assert.Equal(0, m.MSearch_Row(1, "Abc"))
@@ -305,7 +305,7 @@ Public Class ContCtrlToolTests
     End Sub
 
     <Fact>
-    Public Sub L18_CsMemMultiKeySort()
+    Public Sub CsMemMultiKeySort()
         Dim rows As String()() = {New String() {"b", "2", "z", "r1"}, New String() {"a", "9", "y", "r2"},
                                   New String() {"b", "10", "x", "r3"}, New String() {"a", "9", "w", "r4"},
                                   New String() {"a", "1", "v", "r5"}}

@@ -47,7 +47,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub M1_StartRestoresSettingsShowsVersionAndAsksForTheProducerCheck()
+    Public Sub StartRestoresSettingsShowsVersionAndAsksForTheProducerCheck()
         Dim settings(,) As String = {{"FILEINFO", "PPTFileName", "C:\talk.pptx"}, {"FILEINFO", "AVIFileName", "C:\talk.avi"},
                                      {"FILEINFO", "FLVFileName", "C:\talk.flv"}, {"RECSETTING", "CAPTMODE_QUALITY", "0"},
                                      {"RECSETTING", "CAPTMODE_MAXSIZE", "2"}}
@@ -77,7 +77,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub M2_DetailPanelTogglesLayoutAndControls()
+    Public Sub DetailPanelTogglesLayoutAndControls()
         Using dlg As New DialogAnswerer
             Dim main = OpenInTrial(dlg)
             Try
@@ -104,7 +104,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub M3_QualityAndSizeSetFrameRateKeyFramesAndTheTrialLimit()
+    Public Sub QualityAndSizeSetFrameRateKeyFramesAndTheTrialLimit()
         Using dlg As New DialogAnswerer
             Dim main = OpenInTrial(dlg)
             Try
@@ -126,7 +126,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub M11_CloseAsksForConfirmation()
+    Public Sub CloseAsksForConfirmation()
         Using dlg As New DialogAnswerer
             Dim main = OpenInTrial(dlg)
             dlg.Click("No")

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Recording jobs M4-M9 through PHARDISPMAIN as the program joins them (start-up check passed by
+''' Recording through PHARDISPMAIN as the program joins them (start-up check passed by
 ''' the login dialog's trial button), and the branches they rest on. Needs MONO_IOMAP=all.
 ''' </summary>
 Public Class RecordingTests
@@ -213,7 +213,7 @@ Public Class RecordingTests
     ' ---- the jobs ----
 
     <Fact>
-    Public Sub M4_FileChoicesNameTheAviAfterThePowerPointAndTheFlvAfterTheAvi()
+    Public Sub FileChoicesNameTheAviAfterThePowerPointAndTheFlvAfterTheAvi()
         OpenMain()
         Dim ppt = MakePptx("talk.pptx", 1)
         Dim shown As New List(Of String)
@@ -232,7 +232,7 @@ Public Class RecordingTests
 
     ''' <summary>Auto start in the compact layout: a full-screen show clicked through to its end.</summary>
     <Fact>
-    Public Sub M5_AutoRecordingOfAFullScreenShowEndsWithTheShow()
+    Public Sub AutoRecordingOfAFullScreenShowEndsWithTheShow()
         main = MainFormTests.OpenInTrial(ans)
         Dim ppt = MakePptx("talk.pptx", 3)
         StartOpenDialogHere()
@@ -256,7 +256,7 @@ Public Class RecordingTests
     ''' moves the slides, pauses, resumes and stops the recording.
     ''' </summary>
     <Fact>
-    Public Sub M6_ManualRecordingOfAWindowedShowStopsFromTheSlideCtrlBar()
+    Public Sub ManualRecordingOfAWindowedShowStopsFromTheSlideCtrlBar()
         OpenMain()
         SetPaths(MakePptx("talk.pptx", 3), P("talk.avi"))
         Dim size As String = Nothing, slides As New List(Of String)
@@ -287,7 +287,7 @@ Public Class RecordingTests
     ''' Application.ExecutablePath: a conversion to its end, then one cancelled from the progress window.
     ''' </summary>
     <Fact>
-    Public Sub M7_ConversionToFlvRunsFfmpegAndCancels()
+    Public Sub ConversionToFlvRunsFfmpegAndCancels()
         Dim si As New ProcessStartInfo("mono", String.Format("VbHost.exe VbTests.RecordingTests ConvertAndCancel ""{0}"" ""{1}"" ""{2}"" ""{3}""",
                                                              MakeAvi("talk.avi", 2), P("talk.flv"), MakeAvi("long.avi", 120), P("long.flv"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
@@ -301,7 +301,7 @@ Public Class RecordingTests
         Assert.Equal("video", Streams(P("talk.flv")))
     End Sub
 
-    ''' <summary>M7's steps as a user takes them; prints the messages shown.</summary>
+    ''' <summary>The FLV conversion's steps as a user takes them; prints the messages shown.</summary>
     Public Shared Function ConvertAndCancel(ByVal avi As String, ByVal flv As String, ByVal longAvi As String, ByVal longFlv As String) As Integer
         Using ans As New DialogAnswerer(), during As New Script(), main = MainFormTests.OpenInTrial(ans)
             Ctl(Of Button)(main, "CBtn_SetupDisp").PerformClick()
@@ -322,7 +322,7 @@ Public Class RecordingTests
 
     ''' <summary>The WAV merge button: the AVI gets the sound, the work file and the WAV go.</summary>
     <Fact>
-    Public Sub M8_MergeButtonPutsTheWavIntoTheAvi()
+    Public Sub MergeButtonPutsTheWavIntoTheAvi()
         OpenMain()
         SetPaths("", MakeAvi("talk.avi", 2))
         Win32Tests.Run("ffmpeg", "-y -loglevel error -f lavfi -i sine=duration=2 """ & P("talk.wav") & """")
@@ -335,7 +335,7 @@ Public Class RecordingTests
 
     ''' <summary>Play: the AVI opens in the player set up as start.sh does (xdg-open, ffplay); a missing one is refused.</summary>
     <Fact>
-    Public Sub M9_PlayOpensTheAviInThePlayer()
+    Public Sub PlayOpensTheAviInThePlayer()
         OpenMain()
         Dim avi = MakeAvi("talk.avi", 2), apps = P("share/applications")
         Directory.CreateDirectory(apps)

@@ -3,8 +3,8 @@ Imports ContCtrlLIB.ContTool
 
 ''' <summary>
 ''' Jobs that pass through the Windows API stand-ins (stubs/win32) and the System.Management one:
-''' focus moves by keybd_event (L1, L2, L5), grid edits and pastes by real keys (L3, L4), disk
-''' sizes (L16), the serial port (L17) and the uploader's AVI time (U2). Keys go through the X
+''' focus moves by keybd_event, grid edits and pastes by real keys, disk sizes, the serial port
+''' and the uploader's AVI time. Keys go through the X
 ''' server (xdotool) to a shown form.
 ''' </summary>
 Public Class Win32Tests
@@ -141,7 +141,7 @@ Public Class Win32Tests
     End Sub
 
     <Fact>
-    Public Sub L3_GridCellEditedByKeysKeepsValueFiltersAndLeavesFormatted()
+    Public Sub GridCellEditedByKeysKeepsValueFiltersAndLeavesFormatted()
         Dim g As New DataGridView With {.Size = New Size(280, 150)}
         g.Columns.Add(New CTextColumn With {.InputMode = CTextColumn.InputModes.数値のみ符号無し整数, .FormatValueType = CTextColumn.FormatValueTypes.数値, .LostFocusFormat = "#,##0"})
         g.Columns.Add(New CTextColumn With {.InputMode = CTextColumn.InputModes.英字のみ, .LostFocusMaxByte = 4})
@@ -166,7 +166,7 @@ Public Class Win32Tests
     End Sub
 
     <Fact>
-    Public Sub L4_DataGridViewPlus_CtrlVPastesABlockDeleteClears()
+    Public Sub DataGridViewPlus_CtrlVPastesABlockDeleteClears()
         Dim g As New DataGridViewPlus With {.Size = New Size(280, 150), .PasteMode = DataGridViewPlus.PasteModes.あり, .AllowUserToAddRows = False}
         For i = 1 To 3
             g.Columns.Add(New CTextColumn)
