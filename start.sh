@@ -2,7 +2,7 @@
 # Starts the recording program as its users start it, with the stand-ins it needs on this machine.
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
-bin="$here/002_VelleTixMain/src/bin/Debug/net48"
+bin="$here/src/VelleTixMain/bin/Debug/net48"
 [ -f "$bin/VelleTixMain.exe" ] || { echo "Build first (see README)"; exit 1; }
 
 # The portal stand-in, reached through the proxy setting; it and the openbox started below

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The one short example of 001_ContCtrlLIB: each control and dialog used as a caller would.
+''' The one short example of ContCtrlLIB: each control and dialog used as a caller would.
 ''' </summary>
 Public Class ExampleForm
     Inherits System.Windows.Forms.Form

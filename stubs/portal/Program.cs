@@ -1,4 +1,4 @@
-// Stand-in for the portal web server that 004_PharUploader posts to (the host of
+// Stand-in for the portal web server that PharUploader posts to (the host of
 // PharUploaderCommon.URL_*): pharstudio_login / getgroup / getcategory / regist / flvupload / delete.
 // The program reaches it as its HTTP proxy (http_proxy = 127.0.0.1:<port>): a CONNECT is answered,
 // then TLS with the portal host's certificate (made by portal.sh), one request per connection.

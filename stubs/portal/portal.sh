@@ -28,7 +28,7 @@ start)
         dotnet build "$here/PortalStub.csproj" -nologo -v q >&2
     fi
     # The portal's host, as the program's URL constants name it.
-    host="$(grep -o 'URL_LOGIN As String = "https://[^/"]*' "$here/../../004_PharUploader/src/PharUploaderCommon.vb" | sed 's|.*https://||')"
+    host="$(grep -o 'URL_LOGIN As String = "https://[^/"]*' "$here/../../src/PharUploader/PharUploaderCommon.vb" | sed 's|.*https://||')"
     if [ ! -f "$certs/portal.crt" ]; then
         mkdir -p "$certs"
         openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=VelleTix portal stand-in CA $(date +%s)" \
