@@ -1134,27 +1134,27 @@ PptCaptureBot:
         Dim strPath As String
         Dim strName As String
         Dim strExt As String
-        Dim pptStr As String
+        Dim aviStr As String
         Dim strItemBefore As String
 
         '初期ファイル名の設定
         sfd_flvFile.FileName = "新しいファイル.flv"
         ' The FLV name suggested follows the AVI output, not the PowerPoint file.
-        pptStr = Trim(CTxt_File_Output.Text)
+        aviStr = Trim(CTxt_File_Output.Text)
 
         Try
-            strPath = System.IO.Path.GetDirectoryName(pptStr)
+            strPath = System.IO.Path.GetDirectoryName(aviStr)
             If strPath = Nothing Then
-                strPath = System.IO.Path.GetPathRoot(pptStr)
+                strPath = System.IO.Path.GetPathRoot(aviStr)
             End If
         Catch
             strPath = ""
         End Try
 
-        strName = System.IO.Path.GetFileName(pptStr)
+        strName = System.IO.Path.GetFileName(aviStr)
         strItemBefore = C_Get_ItemBefore(strName, ".")
 
-        strExt = System.IO.Path.GetExtension(pptStr)
+        strExt = System.IO.Path.GetExtension(aviStr)
 
         If RTrim(strItemBefore) <> "" Then
             sfd_flvFile.FileName = strItemBefore & ".flv"
