@@ -1,5 +1,5 @@
 ''' <summary>
-''' Recording through PHARDISPMAIN as the program joins them (start-up check passed by
+''' The recording steps through PHARDISPMAIN as the program joins them (start-up check passed by
 ''' the login dialog's trial button), and the branches they rest on. Needs MONO_IOMAP=all.
 ''' </summary>
 Public Class RecordingTests
